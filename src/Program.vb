@@ -1,0 +1,86 @@
+Imports System.Threading
+
+Friend Module Program
+
+    ''' <summary>
+    ''' Kept for the process lifetime. It is created already owned, so only the first process gets
+    ''' createdNew.
+    ''' </summary>
+    Private _singleInstanceMutex As Mutex
+    Private Const MutexName As String = "fenriZa_SingleInstance"
+    Private Const ShowEventName As String = "fenriZa_ShowWindow"
+
+    ''' <summary>Αποδέσμευση του mutex.</summary>
+    Friend Sub ReleaseSingleInstance()
+        Try
+            _singleInstanceMutex?.ReleaseMutex()
+        Catch
+        End Try
+    End Sub
+
+    <STAThread>
+    Public Sub Main()
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+
+        ' Αν η γραμμή εντολών περιέχει --shortcut-* εκτελείται μόνο η ενέργεια,
+        ' χωρίς νέο instance.
+        Dim args = Environment.GetCommandLineArgs()
+        ' Shortcut arguments run their action and return before the mutex is touched, so they work
+        ' while a main window is open and never claim the single-instance slot.
+        If args.Any(Function(a) a.StartsWith("--shortcut-", StringComparison.OrdinalIgnoreCase)) Then
+            MainForm.RunShortcutFromArgs(args)
+            Return
+        End If
+
+        Dim createdNew As Boolean
+        _singleInstanceMutex = New Mutex(True, MutexName, createdNew)
+
+        If Not createdNew Then
+            ' Υπάρχει ήδη instance — σήκωσε το παράθυρο του και φύγε
+            Try
+                ' Wakes the first instance's listener. If its event does not exist yet, the
+                ' exception is swallowed and this process just exits.
+                Using handle = EventWaitHandle.OpenExisting(ShowEventName)
+                    handle.[Set]()
+                End Using
+            Catch
+            End Try
+            Return
+        End If
+
+        Dim startMinimized = Environment.GetCommandLineArgs().Any(
+            Function(a) a.Equals("--startup", StringComparison.OrdinalIgnoreCase))
+        Dim mainWindow = New MainForm(startMinimized)
+
+        ' Νήμα που ακούει για αίτημα εμφάνισης από δεύτερο instance
+        Dim waitHandle = New EventWaitHandle(False, EventResetMode.AutoReset, ShowEventName)
+        Try
+            ' Waits with a 1-second timeout in a loop. The event is AutoReset, so each Set
+            ' produces one ShowWindow call, marshalled to the UI thread with BeginInvoke. The loop
+            ' ends when BeginInvoke throws.
+            Dim listenThread = New Thread(
+                Sub()
+                    While True
+                        If waitHandle.WaitOne(1000) Then
+                            Try
+                                mainWindow.BeginInvoke(Sub() mainWindow.ShowWindow())
+                            Catch
+                                Exit While
+                            End Try
+                        End If
+                    End While
+                End Sub)
+            ' As a background thread it never keeps the process alive after the main window
+            ' closes.
+            listenThread.IsBackground = True
+            listenThread.Start()
+
+            Application.Run(mainWindow)
+        Finally
+            ' Disposed only after Application.Run returns.
+            waitHandle.Dispose()
+        End Try
+    End Sub
+
+End Module
