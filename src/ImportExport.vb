@@ -72,7 +72,7 @@ Public Module ImportExport
         If String.IsNullOrWhiteSpace(text) Then Return result
         ' Removes a leading U+FEFF so the first header cell compares as "name" rather than with
         ' the mark glued to it.
-        If text.StartsWith(ChrW(&HFEFF)) Then text = text.Substring(1)
+        If text.StartsWith(ChrW(&HFEFF), StringComparison.Ordinal) Then text = text.Substring(1)
 
         ' Quoted fields may contain line breaks, so records come from the quote-aware tokenizer
         ' rather than from splitting on newlines.
@@ -506,7 +506,7 @@ Public Module ImportExport
         Dim result As New List(Of VaultEntry)
 
         If String.IsNullOrWhiteSpace(text) Then Return result
-        If text.StartsWith(ChrW(&HFEFF)) Then text = text.Substring(1)
+        If text.StartsWith(ChrW(&HFEFF), StringComparison.Ordinal) Then text = text.Substring(1)
 
         ' The header is the first record whatever its column names; unknown columns are simply
         ' ignored.

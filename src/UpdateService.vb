@@ -243,7 +243,7 @@ Public Module UpdateService
 
                 ' SHA-256 έλεγχος μόνο αν ο manifest δίνει sha
                 If Not String.IsNullOrWhiteSpace(f.Sha256) Then
-                    Dim hash As String = Convert.ToHexString(SHA256.HashData(bytes)).ToLowerInvariant()
+                    Dim hash As String = BitConverter.ToString(SHA256.Create().ComputeHash(bytes)).Replace("-", "").ToLowerInvariant()
                     If Not String.Equals(hash, f.Sha256, StringComparison.OrdinalIgnoreCase) Then Return False
                 End If
 

@@ -57,8 +57,8 @@ Public Class VaultService
 
         ' A fresh random salt and nonce on every save give each file its own key and nonce; both
         ' are written unencrypted into the header so LoadVault can rebuild the key.
-        Dim salt As Byte() = RandomNumberGenerator.GetBytes(SaltSize)
-        Dim nonce As Byte() = RandomNumberGenerator.GetBytes(NonceSize)
+        Dim salt As Byte() = New Byte(SaltSize - 1) {} : RandomNumberGenerator.Create().GetBytes(salt)
+        Dim nonce As Byte() = New Byte(NonceSize - 1) {} : RandomNumberGenerator.Create().GetBytes(nonce)
         Dim key As Byte() = DeriveKey(masterPassword, salt, Iterations)
 
         Dim jsonText As String = JsonSerializer.Serialize(content, New JsonSerializerOptions With {.WriteIndented = True})
@@ -174,6 +174,6 @@ Public Class VaultService
         ' PBKDF2 with HMAC-SHA256 over the UTF-8 password bytes; the same password, salt and count
         ' always give the same 32-byte key, which lets LoadVault reproduce the key used at save
         ' time.
-        Return Rfc2898DeriveBytes.Pbkdf2(Encoding.UTF8.GetBytes(masterPassword), salt, iterationCount, HashAlgorithmName.SHA256, KeySize)
+        Return New Rfc2898DeriveBytes(Encoding.UTF8.GetBytes(masterPassword), salt, iterationCount, HashAlgorithmName.SHA256).GetBytes(KeySize)
     End Function
 End Class
