@@ -9,7 +9,7 @@ Public Class AboutForm
         Dim publishTime = GetPublishTime()
         lblTitle.Text = "fenriZa, Έκδοση " & CurrentVersion() & " — " & publishTime.ToString("dd/MM/yyyy HH:mm")
 
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
         Me.ActiveControl = btnOK
     End Sub
 

@@ -13,7 +13,7 @@ Public Class BackupManagerForm
         ' instance itself.
         Me.Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
         RefreshList()
     End Sub
 

@@ -95,7 +95,6 @@ Partial Class ChangePasswordForm
         ' 
         ' btnOK
         ' 
-        btnOK.DialogResult = DialogResult.OK
         btnOK.Location = New Point(220, 198)
         btnOK.Name = "btnOK"
         btnOK.Size = New Size(90, 28)

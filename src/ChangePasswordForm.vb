@@ -19,12 +19,12 @@ Public NotInheritable Class ChangePasswordForm
     Private Sub ChangePasswordForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Icon = DirectCast(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
     End Sub
 
     ''' <summary>
-    ''' btnOK carries DialogResult.OK, so every click would close the dialog; each failed check sets
-    ''' DialogResult back to None to keep it open and moves focus to the offending box. Checks run
+    ''' Only when every check passes does btnOK set DialogResult.OK and close the dialog; each failed
+    ''' check keeps it open and moves focus to the offending box. Checks run
     ''' in order: current not empty, new at least 4 characters ("abc" fails, "abcd" passes),
     ''' confirmation equal to new.
     ''' </summary>
@@ -50,6 +50,8 @@ Public NotInheritable Class ChangePasswordForm
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             DialogResult = DialogResult.None
             _txtConfirm.Focus()
+            Return
         End If
+        DialogResult = DialogResult.OK
     End Sub
 End Class

@@ -54,7 +54,7 @@ Public Class DuplicateResolveForm
     Private Sub DuplicateResolveForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
         curWeb.Text = _existing.Website
         othWeb.Text = _candidate.Website

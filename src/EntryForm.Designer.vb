@@ -165,7 +165,6 @@ Partial Class EntryForm
         ' 
         ' _btnOk
         ' 
-        _btnOk.DialogResult = DialogResult.OK
         _btnOk.Location = New Point(12, 452)
         _btnOk.Name = "_btnOk"
         _btnOk.Size = New Size(90, 28)

@@ -88,15 +88,14 @@ Public Class EntryForm
     End Sub
 
     ''' <summary>
-    ''' The button's DialogResult is OK, so the dialog closes after this handler returns unless the
-    ''' handler resets DialogResult.
+    ''' The handler sets DialogResult to OK, closing the dialog, only once the entry passes the check.
     ''' </summary>
     Private Sub _btnOk_Click(sender As Object, e As EventArgs) Handles _btnOk.Click
         'validate
         If _txtWebsite.Text.Trim() = "" Then
             MessageBox.Show("Πρέπει να συμπληρώσετε την ιστοσελίδα.", "Ειδοποίηση",
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' Setting None cancels the pending close, so the user can enter the website.
+            ' No result is set, so the dialog stays open for the user to enter the website.
             DialogResult = DialogResult.None
             _txtWebsite.Focus()
             Return
@@ -113,6 +112,7 @@ Public Class EntryForm
         _entry.Folder = _txtFolder.Text.Trim()
         _entry.IsFavorite = _chkFavorite.Checked
         _entry.DateModified = DateTime.Now
+        DialogResult = DialogResult.OK
     End Sub
 
 #End Region

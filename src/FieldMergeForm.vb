@@ -35,7 +35,7 @@ Partial Public Class FieldMergeForm
         ' Clone returns Object, so the result is cast back to Icon.
         Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
     End Sub
 
     '----------------------------------------------------------------------
@@ -95,7 +95,9 @@ Partial Public Class FieldMergeForm
             .Username = _txtUsername.Text.Trim(),
             .Password = _txtPassword.Text,
             .Notes = _txtNotes.Text,
-            .DateAdded = _base.DateAdded
+            .DateAdded = _base.DateAdded,
+            .Folder = _base.Folder,
+            .IsFavorite = _base.IsFavorite
         }
     End Sub
 

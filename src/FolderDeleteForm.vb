@@ -15,7 +15,7 @@ Public Class FolderDeleteForm
         ' The form gets a clone of the shared application icon, not the shared instance itself.
         Me.Icon = DirectCast(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
     End Sub
 
     Private Sub btnFull_Click(sender As Object, e As EventArgs) Handles btnFull.Click

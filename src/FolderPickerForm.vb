@@ -31,7 +31,7 @@ Public Class FolderPickerForm
     Private Sub FolderPickerForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Icon = DirectCast(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
         Dim rootItem = tree.Nodes.Add("Χωρίς φάκελο")
         rootItem.Tag = ""

@@ -78,7 +78,6 @@ Partial Class LoginForm
         ' 
         ' btnOK
         ' 
-        btnOK.DialogResult = DialogResult.OK
         btnOK.Location = New Point(220, 174)
         btnOK.Name = "btnOK"
         btnOK.Size = New Size(90, 28)

@@ -24,7 +24,7 @@ Public Class LoginForm
     Private Sub LoginForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
         If _setupMode Then
             Text = "Ρύθμιση κύριου κωδικού"
@@ -43,15 +43,17 @@ Public Class LoginForm
         ' Length counts characters, so "abc" is rejected and "abcd" passes.
         If _txtPassword.Text.Length < 4 Then
             MessageBox.Show("Ο κύριος κωδικός πρέπει να έχει τουλάχιστον 4 χαρακτήρες.", "Ειδοποίηση", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' btnOK's DialogResult is OK, so the dialog would close after this handler; resetting
-            ' it to None keeps the dialog open for another try.
+            ' Only a passing check sets OK (Mono closes a dialog as soon as a button sets its
+            ' result), so the dialog stays open for another try.
             DialogResult = DialogResult.None
             Return
         End If
         If _setupMode AndAlso _txtConfirm.Text <> _txtPassword.Text Then
             MessageBox.Show("Οι δύο κωδικοί δεν ταιριάζουν.", "Ειδοποίηση", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            ' Same reset as above; this is the last step, so no Return is needed.
+            ' Same as above.
             DialogResult = DialogResult.None
+            Return
         End If
+        DialogResult = DialogResult.OK
     End Sub
 End Class

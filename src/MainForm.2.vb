@@ -37,6 +37,9 @@ Partial Public Class MainForm
         ' Starts with an empty list, so code that reads _entries before the vault is unlocked sees
         ' zero rows instead of Nothing.
         _entries = New List(Of VaultEntry)()
+        _deleted = New List(Of VaultEntry)()
+        _vaultFolders = New List(Of String)()
+        _deletedFolders = New List(Of DeletedFolder)()
         ' Loaded first because SetTheme, LoadCustomFromSettings and RestoreWindowState all read
         ' _settings.
         _settings = SettingsService.Load()
@@ -141,6 +144,93 @@ Partial Public Class MainForm
             End If
         Catch
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Recovers from an interrupted update, then starts the two update timers in automatic mode
+    ''' (any mode but "Manual", as UpdateSettingsForm reads it) or stops them in manual mode. Called
+    ''' again after the update settings change.
+    ''' </summary>
+    Private Sub SetupUpdateChecking()
+        UpdateService.RecoverFromInterruptedUpdate()
+        If _updateTimer Is Nothing Then
+            ' Πρώτος έλεγχος 15 δευτερόλεπτα μετά την εκκίνηση, έπειτα κάθε 2 ώρες (όπως λέει το UpdateSettingsForm).
+            _updateDelayTimer = New System.Windows.Forms.Timer With {.Interval = 15000}
+            AddHandler _updateDelayTimer.Tick, Sub()
+                                                   _updateDelayTimer.Stop()
+                                                   CheckForUpdate(False)
+                                               End Sub
+            _updateTimer = New System.Windows.Forms.Timer With {.Interval = 2 * 60 * 60 * 1000}
+            AddHandler _updateTimer.Tick, Sub() CheckForUpdate(False)
+        End If
+        _updateDelayTimer.Stop()
+        _updateTimer.Stop()
+        If Not String.Equals(_settings.UpdateMode, "Manual", StringComparison.OrdinalIgnoreCase) Then
+            _updateDelayTimer.Start()
+            _updateTimer.Start()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Checks _settings.UpdateUrl (empty means the built-in address). A newer version is
+    ''' downloaded into a staging folder, marked pending and applied when the program closes. With
+    ''' interactive False (the timers) only a downloaded update is told, through the tray balloon;
+    ''' with True every outcome is shown and the download waits for the user's yes.
+    ''' </summary>
+    Private Async Sub CheckForUpdate(interactive As Boolean)
+        If _updateCheckInProgress OrElse (_applyUpdateOnClose AndAlso Not interactive) Then Return
+        _updateCheckInProgress = True
+        Try
+            Dim info = Await UpdateService.CheckForUpdateAsync(_settings.UpdateUrl)
+            If info Is Nothing Then
+                If interactive Then MessageBox.Show("Έχετε την τελευταία έκδοση (" & UpdateService.CurrentVersion() & ").",
+                                                    "Αναβάθμιση", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return
+            End If
+            If interactive AndAlso MessageBox.Show(
+                    $"Υπάρχει νέα έκδοση {info.Version} ({info.Released})." & vbCrLf & info.Notes & vbCrLf & vbCrLf &
+                    "Να γίνει λήψη; Η αναβάθμιση θα εφαρμοστεί με το κλείσιμο της εφαρμογής.",
+                    "Αναβάθμιση", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
+
+            Dim stagingDir = IO.Path.Combine(IO.Path.GetTempPath(), "fenriZa_update_" & info.Version)
+            If Not Await UpdateService.DownloadAsync(info, stagingDir) Then
+                UpdateService.CleanStaging(stagingDir)
+                If interactive Then MessageBox.Show("Η λήψη της αναβάθμισης απέτυχε ή τα αρχεία δεν πέρασαν τον έλεγχο.",
+                                                    "Αναβάθμιση", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
+            End If
+            UpdateService.WritePendingMarker(stagingDir, info.Version)
+            _applyUpdateOnClose = True
+            Dim msg = $"Η έκδοση {info.Version} λήφθηκε και θα εγκατασταθεί με το κλείσιμο της εφαρμογής."
+            If interactive Then
+                MessageBox.Show(msg, "Αναβάθμιση", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ElseIf _notifyIcon IsNot Nothing Then
+                _notifyIcon.ShowBalloonTip(5000, "fenriZa", msg, ToolTipIcon.Info)
+            End If
+        Catch ex As Exception
+            ' Σε αυτόματο έλεγχο (π.χ. χωρίς δίκτυο) δεν ενοχλείται ο χρήστης.
+            If interactive Then MessageBox.Show("Σφάλμα ελέγχου για αναβάθμιση: " & ex.Message,
+                                                "Αναβάθμιση", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            _updateCheckInProgress = False
+        End Try
+    End Sub
+
+    Private Sub MnuCheckUpdateNow_Click(sender As Object, e As EventArgs)
+        CheckForUpdate(True)
+    End Sub
+
+    ''' <summary>
+    ''' Only OK stores the mode; the timers then follow it at once.
+    ''' </summary>
+    Private Sub MnuUpdateSettings_Click(sender As Object, e As EventArgs)
+        Using dlg As New UpdateSettingsForm(_settings)
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            _settings.UpdateMode = dlg.UpdateMode
+            SettingsService.Save(_settings)
+            SetupUpdateChecking()
+            SetStatus("Οι ρυθμίσεις αναβάθμισης αποθηκεύτηκαν.")
+        End Using
     End Sub
 
 

@@ -376,6 +376,16 @@ Partial Public Class MainForm
         DeleteFolders(sources, mode)
     End Sub
 
+    ''' <summary>Mode 1: οι εγγραφές των φακέλων πηγαίνουν κι αυτές στον κάδο.</summary>
+    Private Sub DeleteFoldersWithRecords()
+        DeleteSelectedFolders(1)
+    End Sub
+
+    ''' <summary>Mode 2: οι εγγραφές μένουν στον θόλο χωρίς φάκελο.</summary>
+    Private Sub DeleteFoldersOnly()
+        DeleteSelectedFolders(2)
+    End Sub
+
     Private Sub ShowPrintMenu(btn As Windows.Forms.Button)
         If btn Is Nothing OrElse _printCtx Is Nothing Then Return
         _printCtx.Show(btn, New Point(0, btn.Height))

@@ -96,6 +96,32 @@ Partial Public Class MainForm
         End If
     End Sub
 
+    Private Sub OnTrayDoubleClick(sender As Object, e As EventArgs)
+        ' The pending single-click action is dropped, so a double-click only shows the window.
+        _singleClickTimer.Stop()
+        ShowWindow()
+    End Sub
+
+    ''' <summary>
+    ''' A click on the balloon copies the password left pending by the quick search; with nothing
+    ''' pending, as on the lock warning, the click counts as activity.
+    ''' </summary>
+    Private Sub OnBalloonPasswordClick(sender As Object, e As EventArgs)
+        If String.IsNullOrEmpty(_pendingPasswordForPaste) Then
+            RegisterActivity()
+            Return
+        End If
+        Dim pwd = _pendingPasswordForPaste
+        _pendingPasswordForPaste = ""
+        Try
+            Clipboard.SetText(pwd)
+        Catch
+            Return
+        End Try
+        StartPasswordClearTimer(pwd)
+        SetStatus("Ο κωδικός αντιγράφηκε στο πρόχειρο. Θα διαγραφεί μετά από 30 δευτερόλεπτα.")
+    End Sub
+
     Private Sub TrayShow_Click(sender As Object, e As EventArgs)
         ShowWindow()
     End Sub
@@ -142,6 +168,30 @@ Partial Public Class MainForm
 
     Private Sub TrayAbout_Click(sender As Object, e As EventArgs)
         MnuAbout_Click(sender, e)
+    End Sub
+
+    Private Sub MnuExit_Click(sender As Object, e As EventArgs)
+        TrayExit_Click(sender, e)
+    End Sub
+
+    Private Sub MnuAbout_Click(sender As Object, e As EventArgs)
+        Using dlg As New AboutForm()
+            dlg.ShowDialog(Me)
+        End Using
+    End Sub
+
+    ''' <summary>Opens Manual.pdf, kept beside the program, with the system's viewer.</summary>
+    Private Sub MnuManual_Click(sender As Object, e As EventArgs)
+        Dim path = System.IO.Path.Combine(AppContext.BaseDirectory, "Manual.pdf")
+        If Not System.IO.File.Exists(path) Then
+            MessageBox.Show("Δεν βρέθηκε το εγχειρίδιο (Manual.pdf).", "Εγχειρίδιο", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return
+        End If
+        Try
+            Process.Start(New ProcessStartInfo(path) With {.UseShellExecute = True})
+        Catch ex As Exception
+            MessageBox.Show($"Αδυναμία ανοίγματος του εγχειριδίου: {ex.Message}", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     Public Sub ShowWindow()
@@ -254,9 +304,9 @@ Partial Public Class MainForm
                 ' The pending marker, the staging folder and the new-version marker are only
                 ' touched when ApplyUpdate reports success; on failure the pending marker is kept.
                 If UpdateService.ApplyUpdate(stagingDir) Then
+                    UpdateService.WriteUpdatedMarker(UpdateService.ReadPendingVersion())
                     UpdateService.ClearPendingMarker()
                     UpdateService.CleanStaging(stagingDir)
-                    UpdateService.WriteUpdatedMarker(UpdateService.ReadPendingVersion())
                 End If
             End If
             _applyUpdateOnClose = False
@@ -600,6 +650,16 @@ Partial Public Class MainForm
         Return _privateOpened
     End Function
 
+    ''' <summary>Whether a process of the browser that OpenPrivate starts is running.</summary>
+    Private Shared Function IsBrowserRunning() As Boolean
+        Try
+            Dim name = System.IO.Path.GetFileNameWithoutExtension(GetDefaultBrowserExe())
+            Return name <> "" AndAlso Process.GetProcessesByName(name).Length > 0
+        Catch
+            Return False
+        End Try
+    End Function
+
     ''' <summary>Reads the default browser executable from the Windows registry.</summary>
     Private Shared Function GetDefaultBrowserExe() As String
         Try
@@ -670,6 +730,24 @@ Partial Public Class MainForm
             End If
         Catch
         End Try
+    End Sub
+
+    ''' <summary>Keeps the password for a later click on the balloon (OnBalloonPasswordClick).</summary>
+    Private Sub StartPasteMonitor(pwd As String)
+        _pendingPasswordForPaste = pwd
+    End Sub
+
+    Private Sub StartUsernameClear(username As String)
+        _pendingUsernameForClear = username
+        _usernameClearTimer.Stop()
+        _usernameClearTimer.Start()
+    End Sub
+
+    ''' <summary>Starts the 30-second clear for a password copied outside this form.</summary>
+    Private Sub StartPasswordClearTimer(pwd As String)
+        _lastCopiedPassword = pwd
+        _clipboardTimer.Stop()
+        _clipboardTimer.Start()
     End Sub
 
 

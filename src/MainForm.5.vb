@@ -5,6 +5,53 @@ Partial Public Class MainForm
 
     ' === Theme context menu ===
 
+    ''' <summary>
+    ''' Fills the Theme menu and, once BuildRibbon has created it, the ribbon's theme drop-down
+    ''' with one item per built-in theme (Tag = theme Name) plus Custom. Each list is cleared
+    ''' first, so a second call rebuilds instead of adding twice.
+    ''' </summary>
+    Private Sub BuildThemeMenus()
+        If mnuTheme IsNot Nothing Then FillThemeItems(mnuTheme.DropDownItems)
+        If _themeCtx IsNot Nothing Then FillThemeItems(_themeCtx.Items)
+    End Sub
+
+    Private Sub FillThemeItems(items As ToolStripItemCollection)
+        items.Clear()
+        For Each t In ThemeManager.AvailableThemes
+            items.Add(New ToolStripMenuItem(t.DisplayName, Nothing, AddressOf ThemeItem_Click) With {.Tag = t.Name})
+        Next
+        items.Add(New ToolStripSeparator())
+        items.Add(New ToolStripMenuItem(ThemeManager.DisplayName("Custom") & "…", Nothing, AddressOf ThemeItem_Click) With {.Tag = "Custom"})
+    End Sub
+
+    ''' <summary>
+    ''' Sets the chosen theme (Custom only after OK in ThemeCustomForm), stores its name in
+    ''' settings.json for the next start and re-themes the window, the menus and the tray menu.
+    ''' </summary>
+    Private Sub ThemeItem_Click(sender As Object, e As EventArgs)
+        Dim name = CStr(DirectCast(sender, ToolStripItem).Tag)
+        If name = "Custom" Then
+            Using dlg As New ThemeCustomForm()
+                If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+                ThemeManager.SetCustomColors(dlg.ResultColors)
+                ThemeManager.SaveCustomToSettings(_settings)
+            End Using
+        Else
+            ThemeManager.SetTheme(name)
+        End If
+        _settings.ThemeName = ThemeManager.CurrentThemeName
+        SettingsService.Save(_settings)
+
+        ThemeManager.Apply(Me)
+        ApplyRibbonTheme()
+        ThemeManager.RefreshMenuIcons(_mainMenu)
+        If _trayCtx IsNot Nothing Then ThemeManager.RefreshTrayIcons(_trayCtx)
+        DwmHelper.ApplyTitleBarTheme(Me, DwmHelper.IsDarkTheme())
+        RefreshFolderHighlight()
+        UpdateThemeMenu()
+        SetStatus("Θέμα: " & ThemeManager.DisplayName(_settings.ThemeName))
+    End Sub
+
     ' === Split-container drag state ===
 
     ''' <summary>
@@ -279,6 +326,16 @@ Partial Public Class MainForm
             If found IsNot Nothing Then Return found
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>Every node of the collection and below it, depth-first, parents before children.</summary>
+    Private Iterator Function AllTreeNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        For Each node As TreeNode In nodes
+            Yield node
+            For Each child In AllTreeNodes(node.Nodes)
+                Yield child
+            Next
+        Next
     End Function
 
     ' === Folder tree highlight: current folder filter or uncategorized node highlighted with accent ===

@@ -300,7 +300,7 @@ Partial Public Class MainForm
         ' Every dragged source is checked against the target. One blocked source refuses the whole
         ' drop here.
         If dragFmt.StartsWith("tree:", StringComparison.Ordinal) Then
-            Dim sources As String() = dragFmt.Substring(5).Split("|"c, StringSplitOptions.RemoveEmptyEntries)
+            Dim sources As String() = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
             For Each src In sources
                 If IsFolderMoveBlocked(src, targetTag) Then
                     blocked = True
@@ -355,7 +355,7 @@ Partial Public Class MainForm
 
         ElseIf dragFmt.StartsWith("grid:", StringComparison.Ordinal) Then
             ' Entry drags are previewed by name or count only. No blocking check applies to them.
-            Dim ids As String() = dragFmt.Substring(5).Split("|"c, StringSplitOptions.RemoveEmptyEntries)
+            Dim ids As String() = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
             If ids.Length = 1 Then
                 Dim entry = _entries.FirstOrDefault(Function(x) x.Id = ids(0))
                 If entry IsNot Nothing Then
@@ -406,14 +406,14 @@ Partial Public Class MainForm
         Dim dragFmt As String = If(CStr(e.Data.GetData(DataFormats.Text)), "")
 
         If dragFmt.StartsWith("tree:", StringComparison.Ordinal) Then
-            Dim sources = dragFmt.Substring(5).Split("|"c, StringSplitOptions.RemoveEmptyEntries).ToList()
+            Dim sources = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries).ToList()
             MoveFoldersToFolder(sources, targetTag)
             ' The selected paths were just rewritten, so the selection set is emptied rather than
             ' left pointing at old paths.
             _treeSelectedTags.Clear()
 
         ElseIf dragFmt.StartsWith("grid:", StringComparison.Ordinal) Then
-            Dim ids = dragFmt.Substring(5).Split("|"c, StringSplitOptions.RemoveEmptyEntries)
+            Dim ids = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
             ' Entries already in the target folder are skipped inside MoveEntriesToFolder.
             MoveEntriesToFolder(ids, targetTag)
 

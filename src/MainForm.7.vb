@@ -10,14 +10,6 @@ Partial Public Class MainForm
     ' ── Folder tree and favorites ──────────────────────────────────────
     ' ── Tag selection & navigation ─────────────────────────────────────
 
-    ''' <summary>
-    ''' Declared with Integer wParam and lParam. It is called from ScrollTreeView to send scroll
-    ''' requests to the folder tree.
-    ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="SendMessage")>
-    Private Shared Function SendMessage(hWnd As IntPtr, Msg As Integer, wParam As Integer, lParam As Integer) As Integer
-    End Function
-
     ' ── Delete selected folders ────────────────────────────────────────
     Private Sub DeleteFolders(paths As List(Of String), Optional mode As Integer = 1)
         ' Mode 1 moves the folders' entries to the recycle bin. Any other mode keeps the entries
@@ -158,6 +150,63 @@ Partial Public Class MainForm
             Catch ex As ExternalException
             End Try
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Imports a Netscape bookmarks HTML file. Bookmarks whose site (and empty user name) the vault
+    ''' already holds are skipped, as in ImportFromFileWith; the others are added with their folders
+    ''' while ProgressForm shows the count, and its Cancel stops the loop, keeping what was added.
+    ''' </summary>
+    Private Sub MnuImportBookmarks_Click(sender As Object, e As EventArgs)
+        If _masterPassword = "" Then
+            MessageBox.Show("Ο θόλος είναι κλειδωμένος.", "Εισαγωγή σελιδοδεικτών", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return
+        End If
+        Dim dlg As New OpenFileDialog With {
+            .Title = "Εισαγωγή σελιδοδεικτών",
+            .Filter = "Αρχείο σελιδοδεικτών HTML|*.html;*.htm|Όλα τα αρχεία|*.*"
+        }
+        If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+
+        Dim incoming As List(Of VaultEntry)
+        Try
+            incoming = BookmarkImportExport.ParseNetscapeHtml(File.ReadAllText(dlg.FileName))
+        Catch ex As Exception
+            MessageBox.Show("Δεν ήταν δυνατό να διαβαστεί το αρχείο: " & ex.Message, "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End Try
+        If incoming.Count = 0 Then
+            MessageBox.Show("Δεν βρέθηκαν σελιδοδείκτες στο αρχείο.", "Εισαγωγή σελιδοδεικτών", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return
+        End If
+
+        Dim added = 0, skipped = 0, cancelled = False
+        Using prg As New ProgressForm("Εισαγωγή σελιδοδεικτών")
+            prg.Show(Me)
+            For i = 0 To incoming.Count - 1
+                If prg.Cancelled Then cancelled = True : Exit For
+                Dim en = incoming(i)
+                prg.UpdateProgress((i + 1) * 100 \ incoming.Count, en.Name, i + 1, incoming.Count)
+                Dim key = DuplicateHelper.NormalizeKey(en.Website, en.Username)
+                If _entries.Any(Function(x) DuplicateHelper.NormalizeKey(x.Website, x.Username) = key) Then
+                    skipped += 1
+                    Continue For
+                End If
+                _entries.Add(en)
+                added += 1
+                ' Ο φάκελος κρατιέται και ως φάκελος του θόλου, όπως στη «Νέος φάκελος».
+                If Not String.IsNullOrEmpty(en.Folder) AndAlso
+                   Not _vaultFolders.Any(Function(f) f.Equals(en.Folder, StringComparison.OrdinalIgnoreCase)) Then
+                    _vaultFolders.Add(en.Folder)
+                End If
+            Next
+            prg.Close()
+        End Using
+
+        If added > 0 Then SaveAndRefresh()
+        MessageBox.Show(If(cancelled, "Η εισαγωγή διακόπηκε. ", "") &
+                        "Εισήχθησαν " & added & " σελιδοδείκτες. Παραλείφθηκαν " & skipped & " διπλότυποι.",
+                        "Εισαγωγή σελιδοδεικτών", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     Private Sub MnuExportBookmarks_Click(sender As Object, e As EventArgs)
@@ -312,7 +361,8 @@ Partial Public Class MainForm
         ' place, so this copy is what CopyFields(snapshot, entry) uses to roll back.
         Dim snapshot As New VaultEntry With {
             .Name = entry.Name, .Website = entry.Website, .Username = entry.Username,
-            .Password = entry.Password, .Notes = entry.Notes, .DateAdded = entry.DateAdded
+            .Password = entry.Password, .Notes = entry.Notes, .DateAdded = entry.DateAdded,
+            .Folder = entry.Folder, .IsFavorite = entry.IsFavorite, .DateModified = entry.DateModified
         }
         Using form As New EntryForm(entry, GetFolderList())
             If form.ShowDialog(Me) = DialogResult.OK Then
@@ -377,6 +427,28 @@ Partial Public Class MainForm
             _deleted.Add(ent)
         Next
         SaveAndRefresh()
+    End Sub
+
+    ''' <summary>
+    ''' The entry in the Tag of the current row, or Nothing when there is no current row or the row
+    ''' carries no entry.
+    ''' </summary>
+    Private Function GetSelectedEntry() As VaultEntry
+        If _grid.CurrentRow Is Nothing Then Return Nothing
+        Return TryCast(_grid.CurrentRow.Tag, VaultEntry)
+    End Function
+
+    ''' <summary>The entries of the selected rows; an empty list when none is selected.</summary>
+    Private Function GetSelectedEntries() As List(Of VaultEntry)
+        Dim result As New List(Of VaultEntry)()
+        For Each row As DataGridViewRow In _grid.SelectedRows
+            If row.Tag IsNot Nothing Then result.Add(DirectCast(row.Tag, VaultEntry))
+        Next
+        Return result
+    End Function
+
+    Private Sub ShowNoSelection()
+        MessageBox.Show("Επιλέξτε πρώτα μια εγγραφή.", "Ειδοποίηση", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
 
@@ -548,6 +620,14 @@ Partial Public Class MainForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The grid menu's items are locals of SetupMenuEventsAndIcons, so they are found in the strip
+    ''' by their order there (separators at 2, 5 and 11).
+    ''' </summary>
+    Private Sub ctx_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        Dim it = DirectCast(sender, ContextMenuStrip).Items
+        UpdateContextMenu(it(0), it(1), it(3), it(4), it(6), it(7), it(8), it(9), it(10))
+    End Sub
 
     Private Sub UpdateContextMenu(mnuVisit As ToolStripMenuItem, mnuPrivate As ToolStripMenuItem,
                                mnuCopyUser As ToolStripMenuItem, mnuCopyPass As ToolStripMenuItem,

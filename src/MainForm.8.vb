@@ -156,6 +156,172 @@ Partial Public Class MainForm
 
     End Sub
 
+    ' ── Συντομεύσεις μενού Έναρξη / εκκίνησης (αρχεία .url, χωρίς COM) ─────
+
+    Private Const ShortcutFileName As String = "fenriZa.url"
+
+    ''' <summary>
+    ''' Runs the action here, except an all-users action ("-all" switch) on Windows without
+    ''' administrator rights: the program is then started again elevated with the switch, so the
+    ''' elevated copy runs the same action through RunShortcutFromArgs, and its exit code is told.
+    ''' </summary>
+    Private Sub ExecShortcut(switchArg As String, action As Action)
+        If switchArg.EndsWith("-all") AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Not IsAdministrator() Then
+            Try
+                Using p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(Application.ExecutablePath, switchArg) With {
+                        .Verb = "runas", .UseShellExecute = True})
+                    p.WaitForExit()
+                    ShortcutMessage(If(p.ExitCode = 0, "Η ενέργεια ολοκληρώθηκε με δικαιώματα διαχειριστή.",
+                                                       "Η ενέργεια με δικαιώματα διαχειριστή απέτυχε."),
+                                    If(p.ExitCode = 0, MessageBoxIcon.Information, MessageBoxIcon.Warning))
+                End Using
+            Catch ex As Exception
+                ShortcutMessage("Δεν ήταν δυνατή η εκτέλεση με δικαιώματα διαχειριστή: " & ex.Message, MessageBoxIcon.Error)
+            End Try
+            Return
+        End If
+        action()
+    End Sub
+
+    Private Shared Function IsAdministrator() As Boolean
+        Try
+            Return New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent()).IsInRole(
+                Security.Principal.WindowsBuiltInRole.Administrator)
+        Catch
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Runs the Do* action of each --shortcut-* switch; the process exit code is 0 only when all
+    ''' of them succeeded, which is what ExecShortcut reads after an elevated run.
+    ''' </summary>
+    Friend Shared Sub RunShortcutFromArgs(args As String())
+        Dim ok = True
+        For Each a In args
+            Select Case a.ToLowerInvariant()
+                Case "--shortcut-create-menu-current" : ok = DoCreateMenuShortcut(False) And ok
+                Case "--shortcut-create-menu-all" : ok = DoCreateMenuShortcut(True) And ok
+                Case "--shortcut-create-startup-current" : ok = DoCreateStartupShortcut(False) And ok
+                Case "--shortcut-create-startup-all" : ok = DoCreateStartupShortcut(True) And ok
+                Case "--shortcut-delete-menu-current" : ok = DoDeleteMenuShortcut(False) And ok
+                Case "--shortcut-delete-menu-all" : ok = DoDeleteMenuShortcut(True) And ok
+                Case "--shortcut-delete-startup-current" : ok = DoDeleteStartupShortcut(False) And ok
+                Case "--shortcut-delete-startup-all" : ok = DoDeleteStartupShortcut(True) And ok
+            End Select
+        Next
+        Environment.ExitCode = If(ok, 0, 1)
+    End Sub
+
+    Friend Shared Function DoCreateMenuShortcut(allUsers As Boolean) As Boolean
+        Return CreateShortcut(If(allUsers, Environment.SpecialFolder.CommonPrograms, Environment.SpecialFolder.Programs))
+    End Function
+
+    Friend Shared Function DoCreateStartupShortcut(allUsers As Boolean) As Boolean
+        Return CreateShortcut(If(allUsers, Environment.SpecialFolder.CommonStartup, Environment.SpecialFolder.Startup))
+    End Function
+
+    Friend Shared Function DoDeleteMenuShortcut(allUsers As Boolean) As Boolean
+        Return DeleteShortcut(If(allUsers, Environment.SpecialFolder.CommonPrograms, Environment.SpecialFolder.Programs))
+    End Function
+
+    Friend Shared Function DoDeleteStartupShortcut(allUsers As Boolean) As Boolean
+        Return DeleteShortcut(If(allUsers, Environment.SpecialFolder.CommonStartup, Environment.SpecialFolder.Startup))
+    End Function
+
+    ''' <summary>
+    ''' Writes fenriZa.url into the folder. An empty folder path (no such place, as on Mono/Linux)
+    ''' writes nothing, so no file lands in the working folder.
+    ''' </summary>
+    Private Shared Function CreateShortcut(folder As Environment.SpecialFolder) As Boolean
+        Dim dir = Environment.GetFolderPath(folder)
+        If dir = "" Then
+            ShortcutMessage("Η θέση της συντόμευσης δεν είναι διαθέσιμη σε αυτό το σύστημα.", MessageBoxIcon.Warning)
+            Return False
+        End If
+        Dim target = Path.Combine(dir, ShortcutFileName)
+        Try
+            File.WriteAllText(target, ShortcutText())
+            ShortcutMessage("Η συντόμευση δημιουργήθηκε: " & target, MessageBoxIcon.Information)
+            Return True
+        Catch ex As Exception
+            ShortcutMessage("Η συντόμευση δεν δημιουργήθηκε: " & ex.Message, MessageBoxIcon.Error)
+            Return False
+        End Try
+    End Function
+
+    Private Shared Function DeleteShortcut(folder As Environment.SpecialFolder) As Boolean
+        Dim dir = Environment.GetFolderPath(folder)
+        If dir = "" Then
+            ShortcutMessage("Η θέση της συντόμευσης δεν είναι διαθέσιμη σε αυτό το σύστημα.", MessageBoxIcon.Warning)
+            Return False
+        End If
+        Dim target = Path.Combine(dir, ShortcutFileName)
+        Try
+            If Not File.Exists(target) Then
+                ShortcutMessage("Δεν υπάρχει συντόμευση: " & target, MessageBoxIcon.Information)
+                Return True
+            End If
+            File.Delete(target)
+            ShortcutMessage("Η συντόμευση διαγράφηκε: " & target, MessageBoxIcon.Information)
+            Return True
+        Catch ex As Exception
+            ShortcutMessage("Η συντόμευση δεν διαγράφηκε: " & ex.Message, MessageBoxIcon.Error)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The .url text: the exe as a file: URL and the versioned icon file beside it, written from
+    ''' AppIcon when missing (best effort). A .url carries no arguments, so a start-up shortcut
+    ''' starts the program like the menu one.
+    ''' </summary>
+    Private Shared Function ShortcutText() As String
+        Dim exe = Application.ExecutablePath
+        Dim ico = Path.Combine(Path.GetDirectoryName(exe), IconFileName)
+        Try
+            If Not File.Exists(ico) Then
+                Using fs = File.Create(ico)
+                    AppIcon.Save(fs)
+                End Using
+            End If
+        Catch
+        End Try
+        Return "[InternetShortcut]" & vbCrLf & "URL=" & New Uri(exe).AbsoluteUri & vbCrLf &
+               "IconFile=" & ico & vbCrLf & "IconIndex=0" & vbCrLf
+    End Function
+
+    ''' <summary>
+    ''' Re-writes the shortcuts that already exist, so they point at the current versioned icon.
+    ''' Folders that are unavailable or not writable are skipped.
+    ''' </summary>
+    Private Sub RefreshExistingShortcuts()
+        For Each folder In {Environment.SpecialFolder.Programs, Environment.SpecialFolder.CommonPrograms,
+                            Environment.SpecialFolder.Startup, Environment.SpecialFolder.CommonStartup}
+            Try
+                Dim dir = Environment.GetFolderPath(folder)
+                If dir = "" Then Continue For
+                Dim target = Path.Combine(dir, ShortcutFileName)
+                If File.Exists(target) AndAlso File.ReadAllText(target) <> ShortcutText() Then
+                    File.WriteAllText(target, ShortcutText())
+                End If
+            Catch
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the message in a box while a window of the program is open; from the command line
+    ''' (no window yet) it goes to the console, so a run there never waits on a modal box.
+    ''' </summary>
+    Private Shared Sub ShortcutMessage(text As String, icon As MessageBoxIcon)
+        If Application.OpenForms.Count > 0 Then
+            MessageBox.Show(text, "Συντομεύσεις", MessageBoxButtons.OK, icon)
+        Else
+            Console.WriteLine(text)
+        End If
+    End Sub
+
     ' ── Εμφάνιση / απόκρυψη κωδικών πρόσβασης στον πίνακα (Εμφάνισης) ─────
 
     Private Sub MnuShowPasswords_Click(sender As Object, e As EventArgs)
@@ -527,6 +693,44 @@ Partial Public Class MainForm
         End Try
 
     End Sub
+
+    ' Τα στοιχεία του drop-down «Εξαγωγή κωδικών»: το καθένα δίνει τον μορφότυπό του.
+    Private Sub ExportPasswords()
+        ExportWithFormat(ExportFormat.Csv)
+    End Sub
+
+    Private Sub ExportPasswordsFirefox()
+        ExportWithFormat(ExportFormat.Firefox)
+    End Sub
+
+    Private Sub ExportPasswordsLastPass()
+        ExportWithFormat(ExportFormat.LastPass)
+    End Sub
+
+    Private Sub ExportPasswordsBitwarden()
+        ExportWithFormat(ExportFormat.Bitwarden)
+    End Sub
+
+    Private Sub ExportPasswordsKeePass()
+        ExportWithFormat(ExportFormat.KeePass)
+    End Sub
+
+    Private Sub ExportPasswordsXlsx()
+        ExportWithFormat(ExportFormat.Xlsx)
+    End Sub
+
+    Private Sub ExportPasswordsXls()
+        ExportWithFormat(ExportFormat.Xls)
+    End Sub
+
+    Private Sub ExportPasswordsXml()
+        ExportWithFormat(ExportFormat.Xml)
+    End Sub
+
+    Private Sub ExportPasswordsTxt()
+        ExportWithFormat(ExportFormat.Txt)
+    End Sub
+
     ''' <summary>
     ''' While the dialog is open it can copy entries into the live vault through callbacks. On OK
     ''' with a backup path, the vault is reloaded from disk and replaces all in-memory lists.

@@ -211,7 +211,7 @@ Partial Public Class MainForm
     ''' ReadOnly fixes only the reference: the set itself is created once and its contents can still
     ''' be added to and cleared. HashSet makes repeated tags collapse into one entry.
     ''' </summary>
-    Private ReadOnly _treeSelectedTags As HashSet(Of String)
+    Private ReadOnly _treeSelectedTags As New HashSet(Of String)
     Private _dragHighlightNode As System.Windows.Forms.TreeNode
 
     ''' <summary>

@@ -97,7 +97,6 @@ Partial Class PasswordPopupForm
         Me._txtSearch.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me._txtSearch.Location = New System.Drawing.Point(10, 8)
         Me._txtSearch.Name = "_txtSearch"
-        Me._txtSearch.PlaceholderText = "Αναζήτηση..."
         Me._txtSearch.Size = New System.Drawing.Size(358, 18)
         Me._txtSearch.TabIndex = 0
         '

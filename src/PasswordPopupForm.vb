@@ -141,7 +141,7 @@ Public Class PasswordPopupForm
         ' Deactivate check.
         AddHandler ctxMenu.Opening, Sub(s, ce) _contextMenuOpen = True
         AddHandler ctxMenu.Closed, Sub(s, ce) _contextMenuOpen = False
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
     End Sub
 

@@ -38,7 +38,7 @@ Public Class PasswordPromptForm
         Handles MyBase.Load
         Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
         Const margin As Integer = 12
         Const labelWidth As Integer = 440

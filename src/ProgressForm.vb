@@ -44,7 +44,7 @@ Public Class ProgressForm : Inherits Form
         ' Cancel only raises the flag; closing the form is left to the caller.
         AddHandler Me._btnCancel.Click, Sub(a, b) Me._cancelled = True
 
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
     End Sub
 
     Public Sub UpdateProgress(percent As Integer, status As String, current As Integer, total As Integer)

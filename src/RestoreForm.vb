@@ -30,7 +30,7 @@ Public Class RestoreForm
     Private Sub RestoreForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
         For Each path In Me._backups
             Me._lstBackups.Items.Add(BackupService.BackupDisplayName(path))

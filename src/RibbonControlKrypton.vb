@@ -154,7 +154,7 @@ Public Class RibbonControl
     ''' Call after all buttons are added; groups are arranged per tab, in creation order.
     ''' </summary>
     Public Sub FinalizeLayout()
-        For Each tab In Me._tabs
+        For Each tab As RibbonTab In Me._tabs
             For Each group In tab.Groups
                 group.Arrange(Me._layoutMode)
             Next
@@ -171,7 +171,7 @@ Public Class RibbonControl
     Public Sub RefreshTheme()
         ThemeManager.ApplyGlobalPalette()
         Dim th = ThemeManager.GetColors()
-        For Each tab In Me._tabs
+        For Each tab As RibbonTab In Me._tabs
             For Each btn In tab.Buttons
                 ' Only buttons whose Tag still holds a Char are redrawn; a button with any
                 ' other Tag keeps its current images.

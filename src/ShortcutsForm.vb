@@ -48,7 +48,7 @@ Public Class ShortcutsForm
     Private Sub ShortcutsForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Icon = CType(MainForm.AppIcon.Clone(), Icon)
         ThemeManager.Apply(Me)
-        Call ControlHoverHelper.ApplyHover(Me, Nothing)
+        Call ControlHoverHelper.ApplyHover(Me)
     End Sub
 
     Private Sub btnCreateMenuCurrent_Click(sender As Object, e As EventArgs) Handles btnCreateMenuCurrent.Click

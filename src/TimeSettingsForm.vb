@@ -69,7 +69,7 @@ Public Class TimeSettingsForm
     Private Sub TimeSettingsForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Me.Icon = CType(MainForm.AppIcon.Clone(), Global.System.Drawing.Icon)
         ThemeManager.Apply(Me)
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
         ' Push settings → controls
         _chkAutoLock.Checked = _source.AutoLockEnabled
         ' The clamp keeps the value inside the control's 1–99 range, because NumericUpDown.Value

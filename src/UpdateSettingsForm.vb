@@ -29,7 +29,7 @@ Public Class UpdateSettingsForm
 
         ThemeManager.Apply(Me)
 
-        ControlHoverHelper.ApplyHover(Me, Nothing)
+        ControlHoverHelper.ApplyHover(Me)
 
         ' Only a case-insensitive "Manual" selects manual; any other value, including Nothing,
         ' falls back to Automatic.

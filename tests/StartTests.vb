@@ -1,0 +1,33 @@
+Public Class StartTests
+    Private Shared Sub Login(password As String, Optional confirm As String = Nothing)
+        Ui.Answer(Of LoginForm)(Sub(f)
+                                    Ui.Find(Of TextBox)(f, "_txtPassword").Text = password
+                                    If confirm IsNot Nothing Then Ui.Find(Of TextBox)(f, "_txtConfirm").Text = confirm
+                                    Ui.Find(Of Button)(f, "btnOK").PerformClick()
+                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J1_FirstStartCreatesTheVaultAndLaterStartsUnlockIt()
+        Ui.Run(Sub()
+                   Using form As New MainForm()
+                       Login("abc", "abc")
+                       Ui.AnswerBox(DialogResult.OK)
+                       Login("abcd", "abce")
+                       Ui.AnswerBox(DialogResult.OK)
+                       Login("abcd", "abcd")
+                       Ui.Invoke(form, "Unlock", True, True)
+                       Assert.True(VaultService.VaultExists())
+                       Assert.Equal(2, Ui.Seen.Count)
+                   End Using
+                   Using form As New MainForm()
+                       Login("wrong")
+                       Ui.AnswerBox(DialogResult.OK)
+                       Login("abcd")
+                       Ui.Invoke(form, "Unlock", True, True)
+                       Assert.Contains("Λάθος", Ui.Seen.Last())
+                       Assert.Equal("abcd", Ui.GetField(form, "_masterPassword"))
+                   End Using
+               End Sub)
+    End Sub
+End Class
