@@ -732,9 +732,17 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    ''' <summary>Keeps the password for a later click on the balloon (OnBalloonPasswordClick).</summary>
+    ''' <summary>
+    ''' Keeps the password for a later click on the balloon (OnBalloonPasswordClick). When the quick
+    ''' search has copied the password itself (an entry without a user name), its 30-second clear
+    ''' starts here, as the popup's balloon promises.
+    ''' </summary>
     Private Sub StartPasteMonitor(pwd As String)
         _pendingPasswordForPaste = pwd
+        Try
+            If Clipboard.GetText() = pwd Then StartPasswordClearTimer(pwd)
+        Catch
+        End Try
     End Sub
 
     Private Sub StartUsernameClear(username As String)

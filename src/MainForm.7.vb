@@ -181,14 +181,14 @@ Partial Public Class MainForm
         End If
 
         Dim added = 0, skipped = 0, cancelled = False
+        Dim keys As New HashSet(Of String)(_entries.Select(Function(x) DuplicateHelper.NormalizeKey(x.Website, x.Username)))
         Using prg As New ProgressForm("Εισαγωγή σελιδοδεικτών")
             prg.Show(Me)
             For i = 0 To incoming.Count - 1
                 If prg.Cancelled Then cancelled = True : Exit For
                 Dim en = incoming(i)
                 prg.UpdateProgress((i + 1) * 100 \ incoming.Count, en.Name, i + 1, incoming.Count)
-                Dim key = DuplicateHelper.NormalizeKey(en.Website, en.Username)
-                If _entries.Any(Function(x) DuplicateHelper.NormalizeKey(x.Website, x.Username) = key) Then
+                If Not keys.Add(DuplicateHelper.NormalizeKey(en.Website, en.Username)) Then
                     skipped += 1
                     Continue For
                 End If
@@ -286,8 +286,10 @@ Partial Public Class MainForm
             Dim idx As Integer = _grid.Rows.Add(rowNumber, e.Id, e.Name, e.Website, e.Username, maskedPassword, ShortNotes(e.Notes), DisplayModified(e))
             ' Storing the entry in Tag ties each row back to its VaultEntry object.
             _grid.Rows(idx).Tag = e
+            ' The row is made current, which also makes it the only selected one: adding the
+            ' first row made that row current, and the actions read the current row.
             If selectedId IsNot Nothing AndAlso e.Id = selectedId Then
-                _grid.Rows(idx).Selected = True
+                _grid.CurrentCell = _grid.Rows(idx).Cells(2)
             End If
         Next
         _grid.ResumeLayout()

@@ -9,6 +9,11 @@ Friend Module Program
     Private _singleInstanceMutex As Mutex
     Private Const MutexName As String = "fenriZa_SingleInstance"
     Private Const ShowEventName As String = "fenriZa_ShowWindow"
+    ''' <summary>
+    ''' Off Windows (Mono) named mutexes and events do not reach other processes, so this port on
+    ''' 127.0.0.1 claims the single-instance slot there and carries the wake-up instead.
+    ''' </summary>
+    Private Const InstancePort As Integer = 47630
 
     ''' <summary>Αποδέσμευση του mutex.</summary>
     Friend Sub ReleaseSingleInstance()
@@ -34,11 +39,22 @@ Friend Module Program
         End If
 
         Dim createdNew As Boolean
-        _singleInstanceMutex = New Mutex(True, MutexName, createdNew)
+        Dim port As Net.Sockets.TcpListener = Nothing
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            _singleInstanceMutex = New Mutex(True, MutexName, createdNew)
+        Else
+            port = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, InstancePort)
+            Try : port.Start() : createdNew = True : Catch : End Try
+        End If
 
         If Not createdNew Then
             ' Υπάρχει ήδη instance — σήκωσε το παράθυρο του και φύγε
             Try
+                If port IsNot Nothing Then
+                    Using New Net.Sockets.TcpClient("127.0.0.1", InstancePort)
+                    End Using
+                    Return
+                End If
                 ' Wakes the first instance's listener. If its event does not exist yet, the
                 ' exception is swallowed and this process just exits.
                 Using handle = EventWaitHandle.OpenExisting(ShowEventName)
@@ -62,7 +78,7 @@ Friend Module Program
             Dim listenThread = New Thread(
                 Sub()
                     While True
-                        If waitHandle.WaitOne(1000) Then
+                        If WaitForWake(waitHandle, port) Then
                             Try
                                 mainWindow.BeginInvoke(Sub() mainWindow.ShowWindow())
                             Catch
@@ -82,5 +98,17 @@ Friend Module Program
             waitHandle.Dispose()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Waits for a second start: up to a second on the event, or (port given) until a connection
+    ''' comes; that one is read until the caller closes it, so the port is free again at once.
+    ''' </summary>
+    Private Function WaitForWake(handle As EventWaitHandle, port As Net.Sockets.TcpListener) As Boolean
+        If port Is Nothing Then Return handle.WaitOne(1000)
+        Using client = port.AcceptTcpClient()
+            client.GetStream().ReadByte()
+        End Using
+        Return True
+    End Function
 
 End Module

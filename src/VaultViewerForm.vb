@@ -266,7 +266,7 @@ Partial Public Class VaultViewerForm
         ' when "Όλα" or "Κάδος" is selected.
         Dim prev = CurrentFolderTag()
         ' With no CurrentFolders callback, the picker gets an empty list.
-        Dim cur = If(CurrentFolders IsNot Nothing, CurrentFolders(), New List(Of String))
+        Dim cur = If(CurrentFolders IsNot Nothing, CurrentFolders.Invoke(), New List(Of String))
         Using picker As New FolderPickerForm(cur, prev)
             If picker.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             Dim target = picker.SelectedFolder
@@ -304,7 +304,7 @@ Partial Public Class VaultViewerForm
                             "Επαναφορά φακέλου", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
-        Dim cur = If(CurrentFolders IsNot Nothing, CurrentFolders(), New List(Of String))
+        Dim cur = If(CurrentFolders IsNot Nothing, CurrentFolders.Invoke(), New List(Of String))
         Using picker As New FolderPickerForm(cur, prev)
             If picker.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             Dim target = picker.SelectedFolder
@@ -386,7 +386,7 @@ Partial Public Class VaultViewerForm
 
         ' The folder list is read before the merge. That way, folders the merge creates still
         ' count as new in the report below.
-        Dim existingFolders = If(CurrentFolders IsNot Nothing, CurrentFolders(), New List(Of String))
+        Dim existingFolders = If(CurrentFolders IsNot Nothing, CurrentFolders.Invoke(), New List(Of String))
         ' A missing CopyToVault callback, or one that returns Nothing, both lead to the failure
         ' message.
         Dim result = If(CopyToVault IsNot Nothing, CopyToVault(entries), Nothing)

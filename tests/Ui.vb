@@ -22,6 +22,9 @@ Public Module Ui
                                     failure = ex
                                 Finally
                                     Answers.Clear()
+                                    ' A timer still running belongs to this thread's loop: the next test
+                                    ' could not start it again, so a new one is made there.
+                                    _timer?.Dispose() : _timer = Nothing
                                     For Each f In Application.OpenForms.Cast(Of Form)().ToList()
                                         Try : f.Dispose() : Catch : End Try
                                     Next
@@ -29,6 +32,8 @@ Public Module Ui
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
+        ' A hung test must not keep the test host alive.
+        t.IsBackground = True
         t.Start()
         If Not t.Join(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("UI test hung")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
@@ -39,7 +44,11 @@ Public Module Ui
         If Directory.Exists(BackupService.BackupsDir()) Then Directory.Delete(BackupService.BackupsDir(), True)
         File.Delete(VaultService.GetVaultPath())
         File.Delete(SettingsService.GetSettingsPath())
+        ' No test may reach the built-in update address: the update check points at this machine.
+        SettingsService.Save(New AppSettings With {.UpdateUrl = LocalUpdateUrl})
     End Sub
+
+    Public Const LocalUpdateUrl As String = "http://127.0.0.1:47631/manifest.json"
 
     ''' <summary>Answers the next open dialog of type T (in order of queueing).</summary>
     Public Sub Answer(Of T As Form)(act As Action(Of T))
@@ -53,6 +62,27 @@ Public Module Ui
                    Seen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)))
                    f.DialogResult = result
                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next Open/Save file dialog with path. Mono shows it in an internal form: the
+    ''' answer goes to path's folder (as the folder list does), types the name and presses Open/Save.
+    ''' </summary>
+    Public Sub AnswerFile(path As String)
+        Answer(Function(f) f.GetType().Name = "DialogForm",
+               Sub(f)
+                   Dim dlg = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                   Dim part = Function(name As String) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
+                   Dim view = part("mwfFileView")
+                   view.GetType().GetMethod("ChangeDirectory", {GetType(Object), GetType(String)}).Invoke(view, {Nothing, IO.Path.GetDirectoryName(path)})
+                   DirectCast(part("fileNameComboBox"), ComboBox).Text = IO.Path.GetFileName(path)
+                   DirectCast(part("openSaveButton"), Button).PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>Answers the next print dialog (Mono's internal DialogForm) with result.</summary>
+    Public Sub AnswerPrint(result As DialogResult)
+        Answer(Function(f) f.GetType().Name = "DialogForm", Sub(f) f.DialogResult = result)
     End Sub
 
     Private Sub Answer(match As Func(Of Form, Boolean), act As Action(Of Form))
