@@ -30,4 +30,19 @@ Public Class StartTests
                    End Using
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub WindowIconStreamHoldsTheThreeSizesAndMonoLoadsEach()
+        For Each size In {16, 32, 48}
+            Using ms = IconHelper.CreateMultiIcon(ChrW(&HE72E), {16, 32, 48}, Drawing.Color.FromArgb(0, 120, 212), 0.6F)
+                Dim header = New Byte(5) {}
+                ms.Read(header, 0, 6)
+                Assert.Equal(3, BitConverter.ToInt16(header, 4))
+                ms.Position = 0
+                Using icon As New Drawing.Icon(ms, size, size)
+                    Assert.Equal(size, icon.Width)
+                End Using
+            End Using
+        Next
+    End Sub
 End Class
