@@ -230,16 +230,22 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Writes fenriZa.url into the folder. An empty folder path (no such place, as on Mono/Linux)
-    ''' writes nothing, so no file lands in the working folder.
+    ''' fenriZa.url's path in the folder, or Nothing, after telling the user, when the folder has
+    ''' no path (no such place, as on Mono/Linux), so no file lands in the working folder.
     ''' </summary>
-    Private Shared Function CreateShortcut(folder As Environment.SpecialFolder) As Boolean
+    Private Shared Function ShortcutTarget(folder As Environment.SpecialFolder) As String
         Dim dir = Environment.GetFolderPath(folder)
         If dir = "" Then
             ShortcutMessage("Η θέση της συντόμευσης δεν είναι διαθέσιμη σε αυτό το σύστημα.", MessageBoxIcon.Warning)
-            Return False
+            Return Nothing
         End If
-        Dim target = Path.Combine(dir, ShortcutFileName)
+        Return Path.Combine(dir, ShortcutFileName)
+    End Function
+
+    ''' <summary>Writes fenriZa.url into the folder.</summary>
+    Private Shared Function CreateShortcut(folder As Environment.SpecialFolder) As Boolean
+        Dim target = ShortcutTarget(folder)
+        If target Is Nothing Then Return False
         Try
             File.WriteAllText(target, ShortcutText())
             ShortcutMessage("Η συντόμευση δημιουργήθηκε: " & target, MessageBoxIcon.Information)
@@ -251,12 +257,8 @@ Partial Public Class MainForm
     End Function
 
     Private Shared Function DeleteShortcut(folder As Environment.SpecialFolder) As Boolean
-        Dim dir = Environment.GetFolderPath(folder)
-        If dir = "" Then
-            ShortcutMessage("Η θέση της συντόμευσης δεν είναι διαθέσιμη σε αυτό το σύστημα.", MessageBoxIcon.Warning)
-            Return False
-        End If
-        Dim target = Path.Combine(dir, ShortcutFileName)
+        Dim target = ShortcutTarget(folder)
+        If target Is Nothing Then Return False
         Try
             If Not File.Exists(target) Then
                 ShortcutMessage("Δεν υπάρχει συντόμευση: " & target, MessageBoxIcon.Information)
@@ -302,9 +304,9 @@ Partial Public Class MainForm
                 Dim dir = Environment.GetFolderPath(folder)
                 If dir = "" Then Continue For
                 Dim target = Path.Combine(dir, ShortcutFileName)
-                If File.Exists(target) AndAlso File.ReadAllText(target) <> ShortcutText() Then
-                    File.WriteAllText(target, ShortcutText())
-                End If
+                If Not File.Exists(target) Then Continue For
+                Dim text = ShortcutText()
+                If File.ReadAllText(target) <> text Then File.WriteAllText(target, text)
             Catch
             End Try
         Next

@@ -3,11 +3,7 @@ Public Class EntryTests
     ''' <summary>An unlocked, shown MainForm over a new vault holding these entries and folders.</summary>
     Friend Shared Function Open(entries As VaultEntry(), ParamArray folders As String()) As MainForm
         Dim form As New MainForm()
-        Ui.Answer(Of LoginForm)(Sub(f)
-                                    Ui.Find(Of TextBox)(f, "_txtPassword").Text = "abcd"
-                                    Ui.Find(Of TextBox)(f, "_txtConfirm").Text = "abcd"
-                                    Ui.Find(Of Button)(f, "btnOK").PerformClick()
-                                End Sub)
+        StartTests.Login("abcd", "abcd")
         Ui.Invoke(form, "Unlock", True, True)
         Live(form).AddRange(entries)
         DirectCast(Ui.GetField(form, "_vaultFolders"), List(Of String)).AddRange(folders)

@@ -1,5 +1,5 @@
 Public Class StartTests
-    Private Shared Sub Login(password As String, Optional confirm As String = Nothing)
+    Friend Shared Sub Login(password As String, Optional confirm As String = Nothing)
         Ui.Answer(Of LoginForm)(Sub(f)
                                     Ui.Find(Of TextBox)(f, "_txtPassword").Text = password
                                     If confirm IsNot Nothing Then Ui.Find(Of TextBox)(f, "_txtConfirm").Text = confirm

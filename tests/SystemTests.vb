@@ -123,11 +123,7 @@ Public Class SystemTests
                    Assert.False(form.Visible)
                    Assert.True(item("_trayMnuShow").Available AndAlso item("_mnuTrayUnlock").Available AndAlso
                                Not item("_mnuTrayLock").Available AndAlso Not item("_mnuTrayNew").Enabled)
-                   Ui.Answer(Of LoginForm)(Sub(f)
-                                               Ui.Find(Of TextBox)(f, "_txtPassword").Text = "abcd"
-                                               Ui.Find(Of TextBox)(f, "_txtConfirm").Text = "abcd"
-                                               Ui.Find(Of Button)(f, "btnOK").PerformClick()
-                                           End Sub)
+                   StartTests.Login("abcd", "abcd")
                    Ui.Invoke(form, "OnTrayDoubleClick", Nothing, EventArgs.Empty)
                    Assert.True(form.Visible)
                    Assert.True(item("_mnuTrayLock").Available AndAlso item("_mnuTrayNew").Enabled AndAlso

@@ -6,19 +6,7 @@ Imports System.Reflection
 Public Class ToolsTests
     ''' <summary>Runs body on an unlocked, shown MainForm over a new vault (password abcd) holding entries.</summary>
     Friend Shared Sub Vault(entries As VaultEntry(), body As Action(Of MainForm))
-        Ui.Run(Sub()
-                   Using form As New MainForm()
-                       Ui.Answer(Of LoginForm)(Sub(f)
-                                                   Ui.Find(Of TextBox)(f, "_txtPassword").Text = "abcd"
-                                                   Ui.Find(Of TextBox)(f, "_txtConfirm").Text = "abcd"
-                                                   Ui.Find(Of Button)(f, "btnOK").PerformClick()
-                                               End Sub)
-                       Ui.Invoke(form, "Unlock", True, True)
-                       DirectCast(Ui.GetField(form, "_entries"), List(Of VaultEntry)).AddRange(entries)
-                       Ui.Invoke(form, "SaveAndRefresh")
-                       body(form)
-                   End Using
-               End Sub)
+        EntryTests.WithVault(entries, body)
     End Sub
 
     Friend Shared Function U(name As String, user As String, pass As String, Optional site As String = "") As VaultEntry
@@ -27,8 +15,7 @@ Public Class ToolsTests
 
     ''' <summary>Makes the named entry's row the current one, as a click does.</summary>
     Private Shared Sub Pick(form As Form, name As String)
-        Dim grid = Ui.Find(Of DataGridView)(form, "_grid")
-        grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.Tag, VaultEntry).Name = name).Cells(2)
+        EntryTests.Pick(form, name)
     End Sub
 
     Private Shared Function Timer(form As Form, name As String) As System.Windows.Forms.Timer
