@@ -115,6 +115,7 @@ Public Module DuplicateHelper
                 If applyAllAction.HasValue AndAlso action = applyAllAction.Value Then
                     ApplyAction(action, Nothing, ex, n)
                 End If
+                res.AppliedIncoming.Add(n)
             Next
             ' Counts every conflict, whatever action was chosen, and stays zero after a cancel.
             If Not res.Cancelled Then res.Merged = conflicts.Count

@@ -186,9 +186,9 @@ Public Module ImportExport
 
     Public Function BuildLastPassCsv(entries As List(Of VaultEntry)) As String
         Dim sb As New StringBuilder()
-        ' The header has six cells, the last being "name grouping", and each row supplies six
-        ' values with totp left empty and the folder in the last position.
-        sb.AppendLine("url,username,password,extra,totp,name grouping")
+        ' The header has seven cells, the last two being "name" and "grouping", and each row
+        ' supplies seven values with totp left empty, then the entry's name and its folder.
+        sb.AppendLine("url,username,password,extra,totp,name,grouping")
         For Each e In entries
             Dim name = If(e.Folder, "")
             ' Nested folders are stored with "/" but written with "\", e.g. "Work/Mail" becomes
@@ -200,6 +200,7 @@ Public Module ImportExport
                 CsvField(If(e.Password, "")),
                 CsvField(If(e.Notes, "")),
                 "",
+                CsvField(If(e.Name, "")),
                 CsvField(name)
             ))
         Next
@@ -616,6 +617,9 @@ Public Module ImportExport
                         ' A null or unknown folderId leaves the entry's Folder untouched.
                         If fid IsNot Nothing AndAlso folderMap.ContainsKey(fid) Then entry.Folder = folderMap(fid)
                     End If
+                    ' An item's own "folder" name, as WriteBitwardenJson writes it, serves when no
+                    ' folderId gave one.
+                    If String.IsNullOrEmpty(entry.Folder) AndAlso item.TryGetProperty("folder", el) Then entry.Folder = el.GetString()
 
                     ' Login object
                     Dim loginEl As JsonElement

@@ -514,9 +514,9 @@ Partial Public Class MainForm
         Dim sources = GetTreeMenuSources()
         If sources.Count = 0 Then Return
 
-        ' Only entries' folders are offered here; the first source is handed to the picker with
-        ' them.
-        Dim allFolders As List(Of String) = _entries.Select(Function(en) If(en.Folder, "")).Where(Function(f) f <> "").Distinct(StringComparer.OrdinalIgnoreCase).OrderBy(Function(f) f, StringComparer.OrdinalIgnoreCase).ToList()
+        ' The entries' and the vault's folders are offered here; the first source is handed to the
+        ' picker with them.
+        Dim allFolders As List(Of String) = GetFolderList()
         Using picker As New FolderPickerForm(allFolders, sources(0))
             If picker.ShowDialog(Me) <> DialogResult.OK Then Return
             Dim newFolder As String = picker.SelectedFolder

@@ -673,12 +673,9 @@ Partial Public Class MainForm
     Private Sub MnuCtxMoveToFolder_Click(sender As Object, e As EventArgs)
         Dim selectedEntries = GetSelectedEntries()
         If selectedEntries Is Nothing OrElse selectedEntries.Count = 0 Then Return
-        ' The candidate folders come from the entries' own folders, made distinct and sorted
-        ' case-insensitively. A folder no entry uses is not offered.
-        Dim allFolders = _entries.Select(Function(en) If(en.Folder, "")).
-                                  Where(Function(f) f <> "").
-                                  Distinct(StringComparer.OrdinalIgnoreCase).
-                                  OrderBy(Function(f) f, StringComparer.OrdinalIgnoreCase).ToList()
+        ' The candidate folders are the entries' folders and the vault's own, so a folder no
+        ' entry uses yet is offered too.
+        Dim allFolders = GetFolderList()
         ' The picker opens at the first selected entry's folder.
         Dim preFolder = If(selectedEntries(0).Folder, "")
         Using dlg As New FolderPickerForm(allFolders, preFolder)

@@ -701,12 +701,12 @@ Public Class TrashForm
             If f = "" Then Continue For
             EnsureFolderExists(f, created)
         Next
-        ' Entries leave the trash before the merge, so each one ends up in only one of the two
-        ' lists.
-        For Each entry In list
+        ' Entries leave the trash once merged, so each one ends up in only one of the two lists; a
+        ' cancelled merge leaves the entries it did not apply in the trash.
+        Dim result As MergeResult = DuplicateHelper.MergeEntries(list, _entries, Me)
+        For Each entry In If(result.Cancelled, result.AppliedIncoming, list)
             _deleted.Remove(entry)
         Next
-        Dim result As MergeResult = DuplicateHelper.MergeEntries(list, _entries, Me)
         ' Saved after both lists have changed, then the tree is rebuilt because folders of
         ' restored entries may no longer be referenced by the trash.
         _save()
@@ -876,12 +876,12 @@ Public Class TrashForm
                     Return String.Equals(eFolder, dfd.Path, StringComparison.OrdinalIgnoreCase) OrElse
                            eFolder.StartsWith(dfd.Path & "/", StringComparison.OrdinalIgnoreCase)
                 End Function).ToList()
-            For Each entry In folderEntries
-                _deleted.Remove(entry)
-            Next
             If folderEntries.Count > 0 Then
                 Dim res = DuplicateHelper.MergeEntries(folderEntries, _entries, Me)
                 mergeReport.AppendLine(DuplicateHelper.ReportText(res))
+                For Each entry In If(res.Cancelled, res.AppliedIncoming, folderEntries)
+                    _deleted.Remove(entry)
+                Next
             End If
 
             ' Removed from `_deletedFolders` in the loop. Restore-all passes a copy for this

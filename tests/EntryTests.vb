@@ -172,6 +172,34 @@ Public Class EntryTests
     End Sub
 
     <Fact>
+    Public Sub CancelAtTheDuplicateKeepsRestoredEntriesAndFolderEntriesInTheBin()
+        WithVault({E("Α"), E("Β", "Παλιά"), E("Δ", "Παλιά")},
+                  Sub(form)
+                      Dim bin = {E("Α"), E("Β", "Παλιά"), E("Δ", "Παλιά")}
+                      For Each x In bin : x.Password = "άλλος" : Next
+                      DirectCast(Ui.GetField(form, "_deleted"), List(Of VaultEntry)).AddRange(bin.Concat({E("Γ")}))
+                      DirectCast(Ui.GetField(form, "_deletedFolders"), List(Of DeletedFolder)).Add(New DeletedFolder With {.Path = "Παλιά", .ParentPath = ""})
+                      Ui.Invoke(form, "SaveAndRefresh")
+                      Ui.Answer(Of TrashForm)(Sub(t)
+                                                  Dim tree = Ui.Find(Of TreeView)(t, "_treeTrash")
+                                                  Pick(t, "Γ", "Α") : Act(t, "RestoreEntry_Selected")
+                                                  tree.SelectedNode = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Παλιά")
+                                                  Act(t, "RestoreFolder_Selected")
+                                                  t.Close()
+                                              End Sub)
+                      ' A conflict resolved before the cancel is applied and leaves the bin.
+                      Click(Of DuplicateResolveForm)("btnCancel") : Ui.AnswerBox(DialogResult.OK)
+                      Click(Of DuplicateResolveForm)("btnUseNew") : Click(Of DuplicateResolveForm)("btnCancel")
+                      Ui.AnswerBox(DialogResult.OK)
+                      Act(form, "MnuTrash_Click")
+                      Dim v = Saved()
+                      Assert.Equal({"Α", "Β", "Γ", "Δ"}, Names(v.Entries))
+                      Assert.Equal({"p", "άλλος", "p"}, {"Α", "Β", "Δ"}.Select(Function(n) v.Entries.Single(Function(x) x.Name = n).Password))
+                      Assert.Equal({"Α", "Δ"}, Names(v.Deleted))
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DuplicateKeyIgnoresSchemeWwwCaseAndEndSlashButNotPathOrUser()
         Dim k = DuplicateHelper.NormalizeKey("bank.gr", "ann")
         Assert.Equal(k, DuplicateHelper.NormalizeKey(" HTTPS://www.Bank.gr/ ", " Ann "))

@@ -166,6 +166,20 @@ Public Class FolderTests
     End Sub
 
     <Fact>
+    Public Sub BothMovePickersOfferFoldersThatHoldNoEntryYet()
+        WithVault({E("Α", "Work"), E("Β")},
+                  Sub(form)
+                      Pick(form, "Β")
+                      PickFolder("Κενός")
+                      Act(form, "MnuCtxMoveToFolder_Click")
+                      ClickNode(form, "Work")
+                      PickFolder("Άδειος")
+                      Act(form, "MnuTreeMoveToFolder_Click")
+                      Assert.Equal({"Άδειος/Work", "Κενός"}, {Folder(form, "Α"), Folder(form, "Β")})
+                  End Sub, "Κενός", "Άδειος")
+    End Sub
+
+    <Fact>
     Public Sub FolderMovesIntoItselfItsChildItsParentOrASpecialNodeAreRefused()
         WithVault({E("Α", "Work"), E("Β", "Work/Mail")},
                   Sub(form)
