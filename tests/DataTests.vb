@@ -23,10 +23,6 @@ Public Class DataTests
         DirectCast(Ui.GetField(form, ctx), ContextMenuStrip).Items(i).PerformClick()
     End Sub
 
-    Private Shared Function Names(entries As IEnumerable(Of VaultEntry)) As String()
-        Return entries.Select(Function(x) x.Name).OrderBy(Function(x) x, StringComparer.Ordinal).ToArray()
-    End Function
-
     Private Shared Sub Login(Of T As Form)()
         Ui.Answer(Of T)(Sub(f)
                             Ui.Find(Of TextBox)(f, "_txtPassword").Text = "abcd"
@@ -50,7 +46,7 @@ Public Class DataTests
                     Ui.AnswerBox(DialogResult.OK)
                     Menu(form, "_importCtx", i)
                 Next
-                Assert.Equal({"bob", "https://fox.gr", "Α", "Β", "Κ", "ΛΠ", "Χρ"}, Names(EntryTests.Saved().Entries))
+                Assert.Equal({"bob", "https://fox.gr", "Α", "Β", "Κ", "ΛΠ", "Χρ"}, EntryTests.Names(EntryTests.Saved().Entries))
                 Assert.Equal("Εισήχθησαν 1 εγγραφές. Παραλείφθηκαν 1 διπλότυπες.", Ui.Seen(0))
                 Assert.Equal(7, EntryTests.Rows(form).Length)
             End Sub)
@@ -74,7 +70,7 @@ Public Class DataTests
                 Assert.Contains("υπάρχουν ήδη (παραλείφθηκαν 1", Ui.Seen(1))
                 Assert.Contains("Δεν βρέθηκαν εγγραφές", Ui.Seen(2))
                 Assert.StartsWith("Σφάλμα ανάλυσης", Ui.Seen(3))
-                Assert.Equal({"Α", "Ν"}, Names(EntryTests.Saved().Entries))
+                Assert.Equal({"Α", "Ν"}, EntryTests.Names(EntryTests.Saved().Entries))
             End Sub)
     End Sub
 
@@ -142,7 +138,7 @@ Public Class DataTests
                 Ui.AnswerFile(P("out"))
                 Ui.Invoke(form, "MnuExportBookmarks_Click", Nothing, EventArgs.Empty)
                 Dim back = BookmarkImportExport.ParseNetscapeHtml(File.ReadAllText(P("out.html")))
-                Assert.Equal({"Mail", "Α", "Τράπεζα"}, Names(back))
+                Assert.Equal({"Mail", "Α", "Τράπεζα"}, EntryTests.Names(back))
                 Assert.Equal("Εργασία", back.Single(Function(x) x.Name = "Mail").Folder)
             End Sub)
     End Sub
@@ -216,7 +212,7 @@ Public Class DataTests
                        Login(Of LoginForm)()
                        Ui.Invoke(form, "Unlock", True, True)
                        Assert.Contains("δεν μπόρεσε να διαβαστεί", Ui.Seen(1))
-                       Assert.Equal({"Α"}, Names(EntryTests.Live(form)))
+                       Assert.Equal({"Α"}, EntryTests.Names(EntryTests.Live(form)))
                    End Using
                    File.Delete(VaultService.GetVaultPath())
                    Using form As New MainForm()
@@ -224,7 +220,7 @@ Public Class DataTests
                        Login(Of LoginForm)()
                        Ui.Invoke(form, "Unlock", True, True)
                        Assert.Contains("Δεν βρέθηκε το vault.bin", Ui.Seen(2))
-                       Assert.Equal({"Α"}, Names(EntryTests.Live(form)))
+                       Assert.Equal({"Α"}, EntryTests.Names(EntryTests.Live(form)))
                    End Using
                End Sub)
     End Sub

@@ -20,7 +20,7 @@ Public Class SecurityTests
 
     <Fact>
     Public Sub J17_ChangesTheMasterPasswordAndReencryptsTheVault()
-        ToolsTests.Vault({ToolsTests.U("a", "u", "p")},
+        EntryTests.WithVault({ToolsTests.U("a", "u", "p")},
             Sub(form)
                 ChangePassword("abcd", "wxyz", "wxyz")
                 Ui.AnswerBox(DialogResult.OK)
@@ -34,7 +34,7 @@ Public Class SecurityTests
 
     <Fact>
     Public Sub ChangePasswordChecksTheFieldsAndTheCurrentPassword()
-        ToolsTests.Vault({},
+        EntryTests.WithVault({},
             Sub(form)
                 Ui.Answer(Of ChangePasswordForm)(Sub(f)
                                                      Dim ok = Ui.Find(Of Button)(f, "btnOK")
@@ -60,7 +60,7 @@ Public Class SecurityTests
 
     <Fact>
     Public Sub J18_LocksNowAutoLocksAfterAWarningAndSavesTheTimes()
-        ToolsTests.Vault({ToolsTests.U("a", "u", "p")},
+        EntryTests.WithVault({ToolsTests.U("a", "u", "p")},
             Sub(form)
                 Ui.Answer(Of TimeSettingsForm)(Sub(f)
                                                    Ui.Find(Of NumericUpDown)(f, "_numMinutes").Value = 3
@@ -94,7 +94,7 @@ Public Class SecurityTests
 
     <Fact>
     Public Sub NoAutoLockWhenDisabledNorWarningWhenOffAndOtherMessagesAreNoActivity()
-        ToolsTests.Vault({ToolsTests.U("a", "u", "p")},
+        EntryTests.WithVault({ToolsTests.U("a", "u", "p")},
             Sub(form)
                 Dim settings = DirectCast(Ui.GetField(form, "_settings"), AppSettings)
                 settings.WarnBeforeLock = False

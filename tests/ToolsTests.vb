@@ -4,19 +4,9 @@ Imports System.Reflection
 
 ''' <summary>J8-J12 and J16 through MainForm and its dialogs, then the clipboard and generator rules.</summary>
 Public Class ToolsTests
-    ''' <summary>Runs body on an unlocked, shown MainForm over a new vault (password abcd) holding entries.</summary>
-    Friend Shared Sub Vault(entries As VaultEntry(), body As Action(Of MainForm))
-        EntryTests.WithVault(entries, body)
-    End Sub
-
     Friend Shared Function U(name As String, user As String, pass As String, Optional site As String = "") As VaultEntry
         Return New VaultEntry With {.Name = name, .Username = user, .Password = pass, .Website = site}
     End Function
-
-    ''' <summary>Makes the named entry's row the current one, as a click does.</summary>
-    Private Shared Sub Pick(form As Form, name As String)
-        EntryTests.Pick(form, name)
-    End Sub
 
     Private Shared Function Timer(form As Form, name As String) As System.Windows.Forms.Timer
         Return DirectCast(Ui.GetField(form, name), System.Windows.Forms.Timer)
@@ -49,9 +39,9 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub J8_CopiesUserAndPasswordAndClearsThePasswordAfter30Seconds()
-        Vault({U("a", "ann", "s3cret")},
+        EntryTests.WithVault({U("a", "ann", "s3cret")},
             Sub(form)
-                Pick(form, "a")
+                EntryTests.Pick(form, "a")
                 Ui.Invoke(form, "ProcessCmdKey", New Message(), Keys.Control Or Keys.U)
                 Assert.Equal("ann", Clipboard.GetText())
                 Ui.Invoke(form, "ProcessCmdKey", New Message(), Keys.Control Or Keys.K)
@@ -67,14 +57,14 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub ClipboardIsKeptOnceOverwrittenAndEmptyOrUnselectedCopiesAreRefused()
-        Vault({U("a", "ann", "s3cret"), U("b", "bob", "")},
+        EntryTests.WithVault({U("a", "ann", "s3cret"), U("b", "bob", "")},
             Sub(form)
-                Pick(form, "a")
+                EntryTests.Pick(form, "a")
                 Ui.Invoke(form, "BtnCopyPass_Click", Nothing, EventArgs.Empty)
                 Clipboard.SetText("δικό μου")
                 Ui.Invoke(form, "ClipboardTimer_Tick", Nothing, EventArgs.Empty)
                 Assert.Equal("δικό μου", Clipboard.GetText())
-                Pick(form, "b")
+                EntryTests.Pick(form, "b")
                 Ui.AnswerBox(DialogResult.OK)
                 Ui.Invoke(form, "BtnCopyPass_Click", Nothing, EventArgs.Empty)
                 Assert.Contains("δεν έχει κωδικό", Ui.Seen.Last())
@@ -88,7 +78,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub J9_ShowsPasswordsAndHidesThemAgainAfterTheSetMinutes()
-        Vault({U("a", "ann", "s3cret")},
+        EntryTests.WithVault({U("a", "ann", "s3cret")},
             Sub(form)
                 Ui.AnswerBox(DialogResult.Yes)
                 Ui.Invoke(form, "ProcessCmdKey", New Message(), Keys.Control Or Keys.D)
@@ -104,7 +94,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub ShowingIsRefusedWithoutConfirmationAndNeverHiddenWhenAutoHideIsOff()
-        Vault({U("a", "ann", "s3cret")},
+        EntryTests.WithVault({U("a", "ann", "s3cret")},
             Sub(form)
                 Ui.AnswerBox(DialogResult.No)
                 ShowItem(form).PerformClick()
@@ -120,7 +110,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub J10_GeneratesAPasswordAloneToTheClipboardAndIntoTheEntryDialog()
-        Vault({},
+        EntryTests.WithVault({},
             Sub(form)
                 Ui.Answer(Of GeneratorForm)(Sub(g)
                                                 Ui.Find(Of NumericUpDown)(g, "_numLength").Value = 20
@@ -148,7 +138,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub GeneratorWithoutAnyClassSaysSoAndCopiesNothing()
-        Vault({},
+        EntryTests.WithVault({},
             Sub(form)
                 Clipboard.SetText("πριν")
                 Dim stayed = False
@@ -173,9 +163,9 @@ Public Class ToolsTests
     ''' the test stops at the paths before it: no site, and the browser check with none found.</summary>
     <Fact>
     Public Sub J11_VisitAndPrivateWithoutASiteSaySoAndFindNoBrowser()
-        Vault({U("a", "ann", "p")},
+        EntryTests.WithVault({U("a", "ann", "p")},
             Sub(form)
-                Pick(form, "a")
+                EntryTests.Pick(form, "a")
                 Ui.AnswerBox(DialogResult.OK)
                 Ui.AnswerBox(DialogResult.OK)
                 Ui.Invoke(form, "MnuCtxVisit_Click", Nothing, EventArgs.Empty)
@@ -203,7 +193,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub J12_QuickSearchCopiesTheUserThenThePasswordOnTheBalloonAndClearsBoth()
-        Vault({U("a", "ann", "pa"), U("b", "bob", "pb")},
+        EntryTests.WithVault({U("a", "ann", "pa"), U("b", "bob", "pb")},
             Sub(form)
                 QuickSearch(form, "BOB")
                 Assert.Equal("bob", Clipboard.GetText())
@@ -221,7 +211,7 @@ Public Class ToolsTests
     ''' on an entry without a user name, is cleared after 30 s as its balloon says.</summary>
     <Fact>
     Public Sub QuickSearchClearsAPasswordItCopiedDirectly()
-        Vault({U("a", "ann", "pa"), U("b", "", "pb")},
+        EntryTests.WithVault({U("a", "ann", "pa"), U("b", "", "pb")},
             Sub(form)
                 QuickSearch(form, "ann", "mnuCopyPass_Click")
                 Assert.Equal("pa", Clipboard.GetText())
@@ -238,7 +228,7 @@ Public Class ToolsTests
     Public Sub J16_PrintsPasswordsAndBookmarksOnTheirPages()
         Dim many = Enumerable.Range(1, 80).Select(Function(i) U("e" & i, "u", "p", "e" & i & ".gr")).ToList()
         many.Add(U("χωρίς κωδικό", "u", "", "x.gr"))
-        Vault(many.ToArray(),
+        EntryTests.WithVault(many.ToArray(),
             Sub(form)
                 Dim pages As New List(Of Integer)
                 For Each handler In {"MnuPrintPasswords_Click", "MnuPrintBookmarks_Click"}
