@@ -35,7 +35,7 @@ Public Class FolderTests
                            End Sub)
     End Sub
 
-    Private Shared Sub PickFolder(tag As String)
+    Friend Shared Sub PickFolder(tag As String)
         Ui.Answer(Of FolderPickerForm)(Sub(f)
                                            Dim t = Ui.Find(Of TreeView)(f, "tree")
                                            t.SelectedNode = DirectCast(Ui.Invoke(f, "FindNode", t.Nodes, tag), TreeNode)

@@ -53,7 +53,7 @@ Public Class SecurityTests
                 Ui.Invoke(form, "MnuChangePassword_Click", Nothing, EventArgs.Empty)
                 Dim said = {"Εισάγετε τον τρέχοντα", "τουλάχιστον 4", "δεν ταιριάζει", "είναι λάθος"}
                 Assert.Equal(said, Ui.Seen.Select(Function(s) said.FirstOrDefault(Function(k) s.Contains(k))).ToArray())
-                Assert.Empty(VaultService.LoadVault("abcd", Nothing).Entries)
+                Assert.Empty(EntryTests.Saved().Entries)
                 Assert.Equal("abcd", Ui.GetField(form, "_masterPassword"))
             End Sub)
     End Sub
@@ -81,7 +81,7 @@ Public Class SecurityTests
                 Assert.False(Ui.GetField(form, "_lockWarnShown"))
                 Idle(form, 3.05)
                 Assert.Equal("", Ui.GetField(form, "_masterPassword"))
-                Assert.Empty(DirectCast(Ui.GetField(form, "_entries"), List(Of VaultEntry)))
+                Assert.Empty(EntryTests.Live(form))
                 Assert.False(form.Visible)
 
                 Ui.SetField(form, "_masterPassword", "abcd")

@@ -132,7 +132,7 @@ Public Class ToolsTests
                                         End Sub)
                 Ui.Invoke(form, "BtnAdd_Click", Nothing, EventArgs.Empty)
                 Assert.Matches("^.{16}$", made)
-                Assert.Equal(made, VaultService.LoadVault("abcd", Nothing).Entries.Single().Password)
+                Assert.Equal(made, EntryTests.Saved().Entries.Single().Password)
             End Sub)
     End Sub
 
