@@ -15,7 +15,7 @@ Public Class AppSettings
     ''' </summary>
     Public Property HidePasswordsMinutes As Integer = 1
     Public Property ThemeName As String = "White"
-	Public Property CustomFormBack As Integer = -1
+	Public Property CustomFormBack As Integer = 0
 	Public Property CustomControlBack As Integer = -1
 	Public Property CustomControlFore As Integer = -1
 	Public Property CustomAccent As Integer = -1
@@ -23,7 +23,7 @@ Public Class AppSettings
 	Public Property CustomGridFore As Integer = -1
 	Public Property CustomMenuBack As Integer = -1
 	Public Property CustomMenuFore As Integer = -1
-	Public Property CustomMenuIconColor As Integer = -1
+	Public Property CustomMenuIconColor As Integer = 0
     Public Property UpdateMode As String = "Automatic"
     Public Property UpdateUrl As String = ""
     Public Property FolderPanelWidth As Integer = 170

@@ -139,8 +139,9 @@ Public Class BookmarkPrintDocument
                     End If
 
                     ' Φόντο για τον φάκελο
-                    g.FillRectangle(New SolidBrush(Color.FromArgb(235, 240, 248)),
-                                    left, y, width, folderH - 2)
+                    Using folderBrush As New SolidBrush(Color.FromArgb(235, 240, 248))
+                        g.FillRectangle(folderBrush, left, y, width, folderH - 2)
+                    End Using
                     g.DrawString(item.FolderName, fntFolder, Brushes.Black,
                                  left + 6, y + 2)
                     y += folderH

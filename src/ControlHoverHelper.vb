@@ -88,6 +88,11 @@ Public Module ControlHoverHelper
             ' the same box again also resets its flags.
             _hoverStates(txt) = False
             _focusStates(txt) = False
+            ' Both flags go when the box is disposed, so a closed dialog is not kept alive here.
+            AddHandler txt.Disposed, Sub()
+                                         _hoverStates.Remove(txt)
+                                         _focusStates.Remove(txt)
+                                     End Sub
             AddHandler txt.MouseEnter, Sub()
                                            _hoverStates(txt) = True
                                            RefreshTxt(txt, resolve())
@@ -116,8 +121,9 @@ Public Module ControlHoverHelper
             AddHandler rdo.MouseLeave, Sub() rdo.ForeColor = resolve().ControlFore
         ElseIf TypeOf ctrl Is LinkLabel Then
             Dim lk = DirectCast(ctrl, LinkLabel)
+            Dim linkColor = lk.LinkColor
             AddHandler lk.MouseEnter, Sub() lk.LinkColor = resolve().Accent
-            AddHandler lk.MouseLeave, Sub() lk.LinkColor = resolve().Accent
+            AddHandler lk.MouseLeave, Sub() lk.LinkColor = linkColor
         ElseIf TypeOf ctrl Is ListBox Then
             Dim lb = DirectCast(ctrl, ListBox)
             AddHandler lb.MouseEnter, Sub() lb.BackColor = ControlPaint.Light(resolve().GridSelectionBack, 0.7F)

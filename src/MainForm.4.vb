@@ -627,14 +627,14 @@ Partial Public Class MainForm
             url = "https://" & url
         End If
         If privateMode Then
-            ' Unlike OpenWebsite, there is no running-browser check here, and a failed normal open
-            ' is silently ignored.
+            ' Unlike OpenWebsite, there is no running-browser check here.
             OpenPrivate(url)
             _privateOpened = True
         Else
             Try
                 Process.Start(New ProcessStartInfo(url) With {.UseShellExecute = True})
-            Catch
+            Catch ex As Exception
+                MessageBox.Show($"Αδυναμία ανοίγματος της ιστοσελίδας: {ex.Message}", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub

@@ -441,10 +441,12 @@ Partial Public Class MainForm
                 _treeSelectedTags.Clear()
                 Return
             End If
-            ' A right click only makes the node current for the context menu's checks; the set is
-            ' kept, so Move and Delete still act on all chosen folders.
+            ' A right click only makes the node current for the context menu's checks. On a chosen
+            ' folder the set is kept, so Move and Delete still act on all chosen folders; on any
+            ' other folder the set is dropped, so they act on the right-clicked one.
             If e.Button = MouseButtons.Right Then
                 _treeFolders.SelectedNode = e.Node
+                If Not _treeSelectedTags.Contains(tag) Then _treeSelectedTags.Clear() : _treeFolders.Invalidate()
                 Return
             End If
             ' Ctrl alone toggles the clicked folder; any other modifier combination is treated as

@@ -105,8 +105,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Clears the folder of every entry in folderPath or below it after the user answers Yes. The
-    ''' count shown in the prompt uses exactly the same match as the clearing loop.
+    ''' Clears the folder of every entry in folderPath or below it, and drops those folders from the
+    ''' stored list, after the user answers Yes. The count shown in the prompt uses exactly the
+    ''' same match as the clearing loop.
     ''' </summary>
     Private Sub DeleteFolder(folderPath As String)
         If String.IsNullOrEmpty(folderPath) Then Exit Sub
@@ -129,6 +130,8 @@ Partial Public Class MainForm
                 entry.Folder = ""
             End If
         Next
+        ' The folder and its subfolders leave the stored list too, by the same rule.
+        _vaultFolders.RemoveAll(Function(f) f.Equals(folderPath, StringComparison.OrdinalIgnoreCase) OrElse f.StartsWith(folderPath & "/", StringComparison.OrdinalIgnoreCase))
 
         _folderFilter = ""
         SaveAndRefresh()

@@ -569,8 +569,11 @@ Partial Public Class MainForm
                 frm.Close()
             End If
         Next
-        ' The timers stop first, so neither one fires against the cleared state.
+        ' The timers stop first, so neither one fires against the cleared state. A password still
+        ' waiting for its 30-second clear is cleared now, as the timer would have done.
+        If _clipboardTimer.Enabled Then ClipboardTimer_Tick(_clipboardTimer, EventArgs.Empty)
         _clipboardTimer.Stop()
+        _lastCopiedPassword = ""
         _pendingPasswordForPaste = ""
         _hidePasswordsTimer.Stop()
         _showPasswords = False

@@ -280,7 +280,8 @@ Public Class PasswordPopupForm
     ''' <summary>
     ''' Copies the username when there is one, otherwise the password, yet hands any password to
     ''' _onPasswordCopied either way. It then opens the website if present and closes after 800 ms.
-    ''' When both fields are empty it does nothing and the popup stays open.
+    ''' When both fields are empty it does nothing and the popup stays open. When the clipboard
+    ''' cannot be written it says so and goes no further.
     ''' </summary>
     Private Sub CopySelectedPassword()
         If _lstResults.SelectedIndex < 0 Then Return
@@ -295,18 +296,24 @@ Public Class PasswordPopupForm
             ' Αν υπάρχει username, αντίγραψε αυτό
             If hasUser Then
                 Try
-                    ' A clipboard failure is swallowed, and the password callback, website and
-                    ' close below still run.
+                    ' A clipboard failure is told, and the password callback, website and feedback
+                    ' below do not run.
                     Clipboard.SetText(entry.Username)
                     _notifyIcon?.ShowBalloonTip(30000, "fenriZa", "Το όνομα χρήστη αντιγράφηκε. Κλικ στο μπαλόνι για κωδικό.", ToolTipIcon.Info)
                     _onUsernameCopied?.Invoke(entry.Username)
-                Catch : End Try
+                Catch
+                    MessageBox.Show("Αδυναμία αντιγραφής στο πρόχειρο.", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return
+                End Try
             Else
                 ' Αν δεν υπάρχει username, αντίγραψε απευθείας κωδικό
                 Try
                     Clipboard.SetText(entry.Password)
                     _notifyIcon?.ShowBalloonTip(5000, "fenriZa", "Ο κωδικός αντιγράφηκε. Θα διαγραφεί από το πρόχειρο σε 30 δευτερόλεπτα.", ToolTipIcon.Info)
-                Catch : End Try
+                Catch
+                    MessageBox.Show("Αδυναμία αντιγραφής στο πρόχειρο.", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return
+                End Try
             End If
 
             ' Καταχώρηση password

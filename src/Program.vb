@@ -74,7 +74,8 @@ Friend Module Program
         Try
             ' Waits with a 1-second timeout in a loop. The event is AutoReset, so each Set
             ' produces one ShowWindow call, marshalled to the UI thread with BeginInvoke. The loop
-            ' ends when BeginInvoke throws.
+            ' ends when BeginInvoke throws on a closed window; before the window's handle exists
+            ' that one wake is lost and the loop goes on.
             Dim listenThread = New Thread(
                 Sub()
                     While True
@@ -82,7 +83,7 @@ Friend Module Program
                             Try
                                 mainWindow.BeginInvoke(Sub() mainWindow.ShowWindow())
                             Catch
-                                Exit While
+                                If mainWindow.IsDisposed Then Exit While
                             End Try
                         End If
                     End While

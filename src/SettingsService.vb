@@ -35,14 +35,15 @@ Public Class SettingsService
     End Function
 
     Public Shared Sub Save(settings As AppSettings)
-        ' Any serialization or write error is swallowed, so the caller gets no sign that saving
-        ' failed.
+        ' A serialization or write error is told to the user, since the changes would otherwise be
+        ' lost unseen at the next start.
         Try
             Dim json = JsonSerializer.Serialize(settings, New JsonSerializerOptions With {
                 .WriteIndented = True
             })
             File.WriteAllText(DefaultSettingsPath, json)
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Αδυναμία αποθήκευσης των ρυθμίσεων: " & ex.Message, "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -359,9 +359,9 @@ Partial Class ThemeCustomForm
         '_pnlPreviewGrid
         '
         Me._pnlPreviewGrid.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me._pnlPreviewGrid.Controls.Add(Me.pnlHeader)
-        Me._pnlPreviewGrid.Controls.Add(Me.lblRow)
         Me._pnlPreviewGrid.Controls.Add(Me.lblRow2)
+        Me._pnlPreviewGrid.Controls.Add(Me.lblRow)
+        Me._pnlPreviewGrid.Controls.Add(Me.pnlHeader)
         Me._pnlPreviewGrid.Location = New System.Drawing.Point(8, 92)
         Me._pnlPreviewGrid.Name = "_pnlPreviewGrid"
         Me._pnlPreviewGrid.Size = New System.Drawing.Size(208, 80)

@@ -188,10 +188,10 @@ Handles _btnFormBack.Click, _btnControlBack.Click,
 
         ' Update header and rows in preview grid
         If _pnlPreviewGrid.Controls.Count > 0 Then
-            ' Grid children are read by position in Controls, as added in InitializeComponent: 0
-            ' is the header panel, 1 the first row, 2 the second row. Reordering them there would
-            ' make these casts throw; the Count checks only guard against missing children.
-            Dim pnlH = CType(_pnlPreviewGrid.Controls(0), Panel)
+            ' Grid children are read by name: InitializeComponent adds them last-docked first, so
+            ' the header sits on top of the two rows. The Count checks only guard against missing
+            ' children.
+            Dim pnlH = pnlHeader
             ' The header uses the control colours, matching GridHeaderBack and GridHeaderFore in
             ' BuildThemeColors.
             pnlH.BackColor = _controlBack
@@ -200,10 +200,10 @@ Handles _btnFormBack.Click, _btnControlBack.Click,
             End If
         End If
         If _pnlPreviewGrid.Controls.Count > 1 Then
-            CType(_pnlPreviewGrid.Controls(1), Label).ForeColor = _gridFore
+            lblRow.ForeColor = _gridFore
         End If
         If _pnlPreviewGrid.Controls.Count > 2 Then
-            Dim row2 = CType(_pnlPreviewGrid.Controls(2), Label)
+            Dim row2 = lblRow2
             ' The second row shows the alternate-row look: control background with grid text, as
             ' GridAltRow gets _controlBack.
             row2.BackColor = _controlBack

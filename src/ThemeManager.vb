@@ -152,19 +152,19 @@ Public Module ThemeManager
     ''' <summary>
     ''' Rebuilds the whole custom set from the eight stored base colours plus the optional icon
     ''' colour, deriving every other member from them. When the theme name is not "Custom" or
-    ''' CustomFormBack is -1, nothing changes and the previous state stays.
+    ''' CustomFormBack is 0, nothing changes and the previous state stays.
     ''' </summary>
     Public Sub LoadCustomFromSettings(settings As AppSettings)
-        ' -1 is treated as "no stored custom colours", so the block runs only when a custom form
-        ' background was saved.
-        If settings.ThemeName = "Custom" AndAlso settings.CustomFormBack <> -1 Then
+        ' 0 (transparent, which no chosen colour is) is treated as "no stored custom colours", so
+        ' the block runs only when a custom form background was saved; opaque white is -1.
+        If settings.ThemeName = "Custom" AndAlso settings.CustomFormBack <> 0 Then
             _currentName = "Custom"
             ' Derived members follow fixed rules. Text on the accent is black or white by IsLight:
             ' accent (0,120,212) gives 0×0.299 + 120×0.587 + 212×0.114 ≈ 94.6, so AccentFore,
             ' GridSelectionFore and StatusFore all come out White. Borders, highlights and
             ' separators are ControlPaint shades of the base colours. Text boxes are white on a
             ' light control background and a slightly lightened control background otherwise. Both
-            ' menu icon colours use the stored icon colour when it is not -1. Otherwise they use
+            ' menu icon colours use the stored icon colour when it is not 0. Otherwise they use
             ' the accent on a light menu and a lightened accent on a dark one.
             _custom = New ThemeColors With {
                 .FormBack = Color.FromArgb(settings.CustomFormBack),
@@ -200,8 +200,8 @@ Public Module ThemeManager
                 .PanelBack = Color.FromArgb(settings.CustomFormBack),
                 .GroupBoxFore = Color.FromArgb(settings.CustomAccent),
                 .StrengthBarBack = ControlPaint.Dark(Color.FromArgb(settings.CustomFormBack), 0.05F),
-                .MenuIconAccent = If(settings.CustomMenuIconColor <> -1, Color.FromArgb(settings.CustomMenuIconColor), If(IsLight(Color.FromArgb(settings.CustomMenuBack)), Color.FromArgb(settings.CustomAccent), ControlPaint.Light(Color.FromArgb(settings.CustomAccent), 0.6F))),
-                .MenuIconNeutral = If(settings.CustomMenuIconColor <> -1, Color.FromArgb(settings.CustomMenuIconColor), If(IsLight(Color.FromArgb(settings.CustomMenuBack)), Color.FromArgb(settings.CustomAccent), ControlPaint.Light(Color.FromArgb(settings.CustomAccent), 0.6F)))
+                .MenuIconAccent = If(settings.CustomMenuIconColor <> 0, Color.FromArgb(settings.CustomMenuIconColor), If(IsLight(Color.FromArgb(settings.CustomMenuBack)), Color.FromArgb(settings.CustomAccent), ControlPaint.Light(Color.FromArgb(settings.CustomAccent), 0.6F))),
+                .MenuIconNeutral = If(settings.CustomMenuIconColor <> 0, Color.FromArgb(settings.CustomMenuIconColor), If(IsLight(Color.FromArgb(settings.CustomMenuBack)), Color.FromArgb(settings.CustomAccent), ControlPaint.Light(Color.FromArgb(settings.CustomAccent), 0.6F)))
             }
             ' The loaded set becomes active at once, while _currentMode keeps whatever built-in
             ' mode was set before.
@@ -226,7 +226,7 @@ Public Module ThemeManager
         settings.CustomMenuFore = _colors.MenuFore.ToArgb()
         ' MenuIconAccent is always written. After a round trip through LoadCustomFromSettings,
         ' this stored value is used for both icon colours instead of the accent-based choice, as
-        ' long as it differs from -1.
+        ' long as it differs from 0.
         settings.CustomMenuIconColor = _colors.MenuIconAccent.ToArgb()
     End Sub
 
@@ -756,7 +756,7 @@ Public Module ThemeManager
                 End If
             ElseIf TypeOf ctrl Is CheckBox Then
                 CType(ctrl, CheckBox).ForeColor = c.LabelFore
-            ElseIf TypeOf ctrl Is Panel Then
+            ElseIf TypeOf ctrl Is Panel AndAlso ctrl.Name <> "_splitBar" Then
                 ' Panels get only a background; their children are styled by the recursion below.
                 CType(ctrl, Panel).BackColor = c.PanelBack
             ElseIf TypeOf ctrl Is GroupBox Then
@@ -858,9 +858,9 @@ Public Module ThemeManager
         For Each item As Object In items
             If TypeOf item Is ToolStripMenuItem Then
                 Dim mi = CType(item, ToolStripMenuItem)
-                ' The old image is disposed before a replacement is assigned, so repeated
-                ' refreshes do not keep the previous bitmaps.
-                If mi.Image IsNot Nothing Then mi.Image.Dispose()
+                ' The old image is disposed only when a replacement is assigned, so repeated
+                ' refreshes do not keep the previous bitmaps and no item keeps a disposed one.
+                If mi.Image IsNot Nothing AndAlso TypeOf mi.Tag Is Char Then mi.Image.Dispose()
                 If mi.Tag IsNot Nothing AndAlso TypeOf mi.Tag Is Char Then
                     mi.Image = IconHelper.Create(CChar(mi.Tag), 16, neutral, 0.7F)
                 End If

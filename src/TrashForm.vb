@@ -277,6 +277,8 @@ Public Class TrashForm
             n.Expand()
         Next
         _treeTrash.EndUpdate()
+        ' Ctrl-chosen folders that left the trash leave the multi-selection too.
+        _treeSelectedTags.RemoveWhere(Function(t) FindNode(_treeTrash.Nodes, t) Is Nothing)
 
         ' If the previous folder disappeared (for example its last entry was restored), the
         ' selection falls back to the "all" node at index 0.

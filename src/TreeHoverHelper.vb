@@ -19,6 +19,8 @@ Friend Module TreeHoverHelper
 
         AddHandler tree.MouseMove, AddressOf HandleMouseMove
         AddHandler tree.MouseLeave, AddressOf HandleMouseLeave
+        ' A disposed tree's entry goes with it, so a closed form is not kept alive here.
+        AddHandler tree.Disposed, Sub(s As Object, e As EventArgs) _hover.Remove(tree)
     End Sub
 
     Public Function GetHoveredNode(ByVal tree As TreeView) As TreeNode

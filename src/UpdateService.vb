@@ -50,13 +50,11 @@ Public Module UpdateService
         Return Path.Combine(AppContext.BaseDirectory, "pending-update.json")
     End Function
 
+    ''' <summary>A write error reaches the caller, which then does not count the update as pending.</summary>
     Public Sub WritePendingMarker(stagingDir As String, version As String)
-        Try
-            Dim json As String = JsonSerializer.Serialize(New With {.version = version, .source = stagingDir},
-                                                          New JsonSerializerOptions() With {.WriteIndented = True})
-            File.WriteAllText(GetPendingMarkerPath(), json)
-        Catch
-        End Try
+        Dim json As String = JsonSerializer.Serialize(New With {.version = version, .source = stagingDir},
+                                                      New JsonSerializerOptions() With {.WriteIndented = True})
+        File.WriteAllText(GetPendingMarkerPath(), json)
     End Sub
 
     Public Function ReadPendingMarker() As String
@@ -239,13 +237,18 @@ Public Module UpdateService
             For Each f As UpdateFileInfo In info.Files
                 If String.IsNullOrWhiteSpace(f.Url) Then Return False
 
-                Dim bytes As Byte() = Await _http.GetByteArrayAsync(WithCacheBuster(f.Url))
+                ' The timeout covers the wait for the headers only, so a large file on a slow
+                ' line is not cut off while its body is still coming in.
+                Dim bytes As Byte()
+                Using resp As HttpResponseMessage = Await _http.GetAsync(WithCacheBuster(f.Url), HttpCompletionOption.ResponseHeadersRead)
+                    resp.EnsureSuccessStatusCode()
+                    bytes = Await resp.Content.ReadAsByteArrayAsync()
+                End Using
 
-                ' SHA-256 έλεγχος μόνο αν ο manifest δίνει sha
-                If Not String.IsNullOrWhiteSpace(f.Sha256) Then
-                    Dim hash As String = BitConverter.ToString(SHA256.Create().ComputeHash(bytes)).Replace("-", "").ToLowerInvariant()
-                    If Not String.Equals(hash, f.Sha256, StringComparison.OrdinalIgnoreCase) Then Return False
-                End If
+                ' SHA-256 έλεγχος: ένα αρχείο χωρίς sha στον manifest απορρίπτεται
+                If String.IsNullOrWhiteSpace(f.Sha256) Then Return False
+                Dim hash As String = BitConverter.ToString(SHA256.Create().ComputeHash(bytes)).Replace("-", "").ToLowerInvariant()
+                If Not String.Equals(hash, f.Sha256, StringComparison.OrdinalIgnoreCase) Then Return False
 
                 If f.Size > 0 AndAlso bytes.Length <> f.Size Then Return False
 

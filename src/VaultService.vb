@@ -73,7 +73,7 @@ Public Class VaultService
         End Using
 
         ' Creates the target folder when a custom path points into one that does not exist yet.
-        Directory.CreateDirectory(Path.GetDirectoryName(fullPath))
+        Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(fullPath)))
         Using fs As New FileStream(fullPath, FileMode.Create, FileAccess.Write)
             Using bw As New BinaryWriter(fs, Encoding.UTF8)
                 ' Byte arrays are written raw without length prefixes and integers as 4-byte

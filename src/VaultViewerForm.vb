@@ -471,7 +471,7 @@ Partial Public Class VaultViewerForm
 
     Private Sub UpdateTrashButton()
         If _btnTrash IsNot Nothing Then
-            ' Called after SelectTreeTag has already changed _view, so the label names the view
+            ' Called whenever the tree selection has changed _view, so the label names the view
             ' the button will switch to.
             If _view = 1 Then _btnTrash.Text = "Ενεργές εγγραφές" Else _btnTrash.Text = "Κάδος ανακύκλωσης"
             UpdateRibbonState()
@@ -605,7 +605,7 @@ Partial Public Class VaultViewerForm
             ' Any other tag is a folder path and becomes the prefix filter used by RefreshGrid.
             _view = 0 : _folderFilter = t
         End If
-        UpdateRibbonState()
+        UpdateTrashButton()
         RefreshGrid()
     End Sub
 

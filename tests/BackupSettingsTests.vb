@@ -47,4 +47,20 @@ Public Class BackupSettingsTests
         File.WriteAllText(SettingsService.GetSettingsPath(), "{not json")
         Assert.Equal(5, SettingsService.Load().AutoLockMinutes)
     End Sub
+
+    <Fact>
+    Public Sub SettingsThatCannotBeWrittenAreReported()
+        Ui.Run(Sub()
+                   ' A folder in the file's place makes the write fail, as a read-only install does.
+                   File.Delete(SettingsService.GetSettingsPath())
+                   Directory.CreateDirectory(SettingsService.GetSettingsPath())
+                   Try
+                       Ui.AnswerBox(DialogResult.OK)
+                       SettingsService.Save(New AppSettings With {.ThemeName = "Office2010Black"})
+                       Assert.Contains("ρυθμίσεων", Ui.Seen.Single())
+                   Finally
+                       Directory.Delete(SettingsService.GetSettingsPath())
+                   End Try
+               End Sub)
+    End Sub
 End Class

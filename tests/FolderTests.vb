@@ -13,7 +13,7 @@ Public Class FolderTests
     End Function
 
     ''' <summary>A click on a tree node: the tree selects it, then reports the click.</summary>
-    Private Shared Sub ClickNode(form As MainForm, tag As String, Optional ctrl As Boolean = False)
+    Private Shared Sub ClickNode(form As MainForm, tag As String, Optional ctrl As Boolean = False, Optional right As Boolean = False)
         ' Mono reads Ctrl from its X11 keyboard table, so a held key is set there.
         Dim kb = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         Dim keys = DirectCast(kb.GetType().GetField("key_state_table", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(kb), Byte())
@@ -21,7 +21,7 @@ Public Class FolderTests
         Try
             Dim n = Node(form, tag)
             Tree(form).SelectedNode = n
-            Ui.Invoke(form, "Tree_NodeMouseClick", Tree(form), New TreeNodeMouseClickEventArgs(n, MouseButtons.Left, 1, 0, 0))
+            Ui.Invoke(form, "Tree_NodeMouseClick", Tree(form), New TreeNodeMouseClickEventArgs(n, If(right, MouseButtons.Right, MouseButtons.Left), 1, 0, 0))
         Finally
             keys(&H11) = 0
         End Try
@@ -150,7 +150,9 @@ Public Class FolderTests
     Public Sub FolderDeleteTakesTheFolderAndBelowButNotLookAlikesAndNoKeepsAll()
         WithVault({E("Α", "Work"), E("Β", "Work/Mail"), E("Γ", "Workshop")},
                   Sub(form)
-                      ClickNode(form, "Work")
+                      ' The menu acts on the right-clicked folder, not on one clicked before.
+                      ClickNode(form, "Workshop")
+                      ClickNode(form, "Work", right:=True)
                       Ui.AnswerBox(DialogResult.No) : Ui.AnswerBox(DialogResult.Yes)
                       Ui.Invoke(form, "DeleteFoldersWithRecords")
                       Assert.Equal(3, Live(form).Count)

@@ -1,3 +1,5 @@
+Imports System.Drawing
+
 ''' <summary>J20 through the ribbon's theme drop-down, then ThemeManager's choice of colours.</summary>
 Public Class ThemeTests
     Private Shared Sub Choose(form As MainForm, tag As String)
@@ -25,6 +27,15 @@ Public Class ThemeTests
                         Assert.Equal(ThemeManager.GetBaseColors("Office2010Black").FormBack.ToArgb(), again.BackColor.ToArgb())
                         Assert.True(ThemeManager.IsDark)
                     End Using
+                    ' A pure white background is kept like any other colour.
+                    Dim white = ThemeManager.GetBaseColors("Office2010Black")
+                    white.FormBack = Color.White
+                    ThemeManager.SetCustomColors(white)
+                    Dim saved = SettingsService.Load()
+                    ThemeManager.SaveCustomToSettings(saved)
+                    ThemeManager.SetTheme("Office2010Black")
+                    ThemeManager.LoadCustomFromSettings(saved)
+                    Assert.Equal(Color.White.ToArgb(), ThemeManager.GetColors().FormBack.ToArgb())
                 End Sub)
         Finally
             ThemeManager.SetTheme("Office2010Blue")

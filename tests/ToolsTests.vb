@@ -52,6 +52,10 @@ Public Class ToolsTests
                 Ui.Invoke(form, "ClipboardTimer_Tick", t, EventArgs.Empty)
                 Assert.False(Clipboard.ContainsText())
                 Assert.False(t.Enabled)
+                ' Locking before the 30 seconds are up clears it at once.
+                Ui.Invoke(form, "ProcessCmdKey", New Message(), Keys.Control Or Keys.K)
+                Ui.Invoke(form, "ProcessCmdKey", New Message(), Keys.Control Or Keys.L)
+                Assert.False(Clipboard.ContainsText())
             End Sub)
     End Sub
 

@@ -95,12 +95,15 @@ Public Class UpdateTests
     Public Async Function WrongShaIsRefusedAndAnOlderOrEqualVersionIsNoUpdate() As Task
         Dim bytes = Encoding.UTF8.GetBytes("fenriZa 99")
         Dim staging = Path.Combine(Path.GetTempPath(), "fenriZa_update_sha_test")
-        Using Serve("99.0.0", bytes, New String("0"c, 64))
-            Dim info = Await UpdateService.CheckForUpdateAsync(Ui.LocalUpdateUrl)
-            Assert.False(Await UpdateService.DownloadAsync(info, staging))
-            Assert.False(File.Exists(Path.Combine(staging, "fenriZa.exe")))
-        End Using
-        UpdateService.CleanStaging(staging)
+        ' A manifest without a hash is refused like one with a wrong hash.
+        For Each sha In {New String("0"c, 64), ""}
+            Using Serve("99.0.0", bytes, sha)
+                Dim info = Await UpdateService.CheckForUpdateAsync(Ui.LocalUpdateUrl)
+                Assert.False(Await UpdateService.DownloadAsync(info, staging))
+                Assert.False(File.Exists(Path.Combine(staging, "fenriZa.exe")))
+            End Using
+            UpdateService.CleanStaging(staging)
+        Next
         For Each version In {UpdateService.CurrentVersion(), "0.9"}
             Using Serve(version, bytes)
                 Assert.Null(Await UpdateService.CheckForUpdateAsync(Ui.LocalUpdateUrl))
