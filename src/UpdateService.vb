@@ -50,11 +50,15 @@ Public Module UpdateService
         Return Path.Combine(AppContext.BaseDirectory, "pending-update.json")
     End Function
 
-    ''' <summary>A write error reaches the caller, which then does not count the update as pending.</summary>
     Public Sub WritePendingMarker(stagingDir As String, version As String)
-        Dim json As String = JsonSerializer.Serialize(New With {.version = version, .source = stagingDir},
-                                                      New JsonSerializerOptions() With {.WriteIndented = True})
-        File.WriteAllText(GetPendingMarkerPath(), json)
+        Try
+            Dim json As String = JsonSerializer.Serialize(New With {.version = version, .source = stagingDir},
+                                                          New JsonSerializerOptions() With {.WriteIndented = True})
+            File.WriteAllText(GetPendingMarkerPath(), json)
+        Catch
+            ' The error goes on to the caller, which then does not count the update as pending.
+            Throw
+        End Try
     End Sub
 
     Public Function ReadPendingMarker() As String
