@@ -858,10 +858,10 @@ Public Module ThemeManager
         For Each item As Object In items
             If TypeOf item Is ToolStripMenuItem Then
                 Dim mi = CType(item, ToolStripMenuItem)
-                ' The old image is disposed only when a replacement is assigned, so repeated
-                ' refreshes do not keep the previous bitmaps and no item keeps a disposed one.
-                If mi.Image IsNot Nothing AndAlso TypeOf mi.Tag Is Char Then mi.Image.Dispose()
                 If mi.Tag IsNot Nothing AndAlso TypeOf mi.Tag Is Char Then
+                    ' The old image is disposed only when a replacement is assigned, so repeated
+                    ' refreshes do not keep the previous bitmaps and no item keeps a disposed one.
+                    If mi.Image IsNot Nothing Then mi.Image.Dispose()
                     mi.Image = IconHelper.Create(CChar(mi.Tag), 16, neutral, 0.7F)
                 End If
                 If mi.HasDropDownItems Then
