@@ -514,7 +514,9 @@ Partial Public Class MainForm
 
     Private Sub SaveAndRefresh()
         ' A backup is taken before every save; if the save then fails, the grid and status stay as
-        ' they were and the backup is kept.
+        ' they were and the backup is kept. A lock that came while a dialog was open has emptied the
+        ' vault in memory and its password, so nothing is written over the file then.
+        If _masterPassword = "" Then Return
         BackupService.CreateBackup()
         Try
             VaultService.SaveVault(_masterPassword, _entries, _deleted, _vaultFolders, _deletedFolders, Nothing)
@@ -747,6 +749,9 @@ Partial Public Class MainForm
 
     Private Sub StartUsernameClear(username As String)
         _pendingUsernameForClear = username
+        ' A new user name ends any earlier entry's password kept for the balloon; the popup hands
+        ' over this entry's own password, if it has one, right after.
+        _pendingPasswordForPaste = ""
         _usernameClearTimer.Stop()
         _usernameClearTimer.Start()
     End Sub

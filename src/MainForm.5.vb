@@ -380,6 +380,9 @@ Partial Public Class MainForm
         If _suppressTreeEvents OrElse ModifierKeys = Keys.Control Then Return
 
         Dim tag As String = If(e.Node IsNot Nothing, CStr(e.Node.Tag), "")
+        ' A node reached by the arrow keys or by the program, outside the chosen folders, ends the
+        ' multi-selection, so Move and Delete act on it; a click chooses it again afterwards.
+        If Not _treeSelectedTags.Contains(tag) Then _treeSelectedTags.Clear() : _treeFolders.Invalidate()
 
         ' Trash is not a filter: selecting "all" raises AfterSelect again, which clears the
         ' filters and refreshes the grid, and then the trash view opens.

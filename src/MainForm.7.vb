@@ -299,8 +299,9 @@ Partial Public Class MainForm
         If firstVisible >= 0 AndAlso firstVisible < _grid.Rows.Count Then
             ' BeginInvoke defers the scroll until the pending layout work has run. The bound check
             ' above skips the restore when filtering left fewer rows: a first visible index of 40
-            ' with only 12 rows is not restored.
-            BeginInvoke(New Action(Sub() _grid.FirstDisplayedScrollingRowIndex = firstVisible))
+            ' with only 12 rows is not restored. It is made again when the scroll runs, since a
+            ' refresh in between, such as selecting a new empty folder, may have left fewer rows.
+            BeginInvoke(New Action(Sub() If firstVisible < _grid.Rows.Count Then _grid.FirstDisplayedScrollingRowIndex = firstVisible))
         End If
         ' Shows the total number of entries next to the number of rows that passed the filters.
         SetStatus($"Εγγραφές: {_entries.Count} · Εμφανίζονται: {_grid.Rows.Count}")

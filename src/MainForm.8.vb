@@ -802,6 +802,9 @@ Partial Public Class MainForm
         ' MergeEntries works on the live _entries list, so merged entries stay in memory even if
         ' the save below throws. The result is returned in both cases.
         result = DuplicateHelper.MergeEntries(entries, _entries, Me)
+        ' A lock during the merge's prompts emptied the vault in memory: nothing is saved, and the
+        ' viewer reports the restore as failed.
+        If _masterPassword = "" Then Return Nothing
 
         Try
             VaultService.SaveVault(_masterPassword, _entries, _deleted, _vaultFolders, _deletedFolders, Nothing)

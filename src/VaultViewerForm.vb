@@ -317,8 +317,9 @@ Partial Public Class VaultViewerForm
                 ' gets "".
                 Dim relative = If(prev = "", e2.Folder, e2.Folder.Substring(prev.Length).TrimStart("/"c))
                 ' Continuing the example with target "Archive": "Mail/Old" becomes
-                ' "Archive/Mail/Old", and an entry directly in "Work" goes to "Archive".
-                Dim actual = If(relative = "", target, target & "/" & relative)
+                ' "Archive/Mail/Old", and an entry directly in "Work" goes to "Archive". With the
+                ' root as target, "Mail/Old" stays "Mail/Old".
+                Dim actual = If(relative = "", target, If(target = "", relative, target & "/" & relative))
                 ' Each entry is cloned one at a time because each clone can get a different
                 ' folder.
                 toRestore.Add(CloneOne(e2, actual))

@@ -172,6 +172,10 @@ Public Class DataTests
                                 FolderTests.PickFolder("Αρχείο")
                                 Ui.AnswerBox(DialogResult.Yes) : Ui.AnswerBox(DialogResult.OK)
                                 Ui.Invoke(v, "RestoreFolder_Other", Nothing, EventArgs.Empty)
+                                ' Again to the root: the subfolder comes back as Υ, not /Υ.
+                                FolderTests.PickFolder("")
+                                Ui.AnswerBox(DialogResult.Yes) : Ui.AnswerBox(DialogResult.OK)
+                                Ui.Invoke(v, "RestoreFolder_Other", Nothing, EventArgs.Empty)
                                 v.Close()
                             End Sub)
                         Ui.Find(Of Button)(m, "_btnView").PerformClick()
@@ -187,6 +191,7 @@ Public Class DataTests
                 Assert.Equal(3, count)
                 Assert.Equal({"Α:Αρχείο", "Β:", "Γ:Αρχείο/Υ"}, copied)
                 Assert.EndsWith("φάκελοι: Αρχείο/Υ", Ui.Seen(4))
+                Assert.EndsWith("φάκελοι: Υ", Ui.Seen(6))
                 Assert.Equal("Η επαναφορά ολοκληρώθηκε.", Ui.Seen.Last())
                 Assert.Empty(EntryTests.Live(form))
                 Assert.Empty(EntryTests.Saved().Entries)

@@ -61,7 +61,7 @@ Public Class EntryTests
     End Sub
 
     ''' <summary>Answers the next EntryForm: sets the boxes given as name/text pairs (ticks a box for non-empty text), then OK.</summary>
-    Private Shared Sub EntryDialog(ParamArray boxes As String())
+    Friend Shared Sub EntryDialog(ParamArray boxes As String())
         Ui.Answer(Of EntryForm)(Sub(f)
                                     For i = 0 To boxes.Length - 1 Step 2
                                         Dim c = Ui.Find(Of Control)(f, boxes(i))

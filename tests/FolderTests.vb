@@ -150,7 +150,11 @@ Public Class FolderTests
     Public Sub FolderDeleteTakesTheFolderAndBelowButNotLookAlikesAndNoKeepsAll()
         WithVault({E("Α", "Work"), E("Β", "Work/Mail"), E("Γ", "Workshop")},
                   Sub(form)
-                      ' The menu acts on the right-clicked folder, not on one clicked before.
+                      ' The menu acts on the folder reached by the arrow keys or right-clicked, not on one clicked before.
+                      ClickNode(form, "Workshop")
+                      Tree(form).SelectedNode = Node(form, "Work")
+                      Ui.AnswerBox(DialogResult.No)
+                      Ui.Invoke(form, "DeleteFoldersWithRecords")
                       ClickNode(form, "Workshop")
                       ClickNode(form, "Work", right:=True)
                       Ui.AnswerBox(DialogResult.No) : Ui.AnswerBox(DialogResult.Yes)

@@ -60,7 +60,7 @@ Public Class SecurityTests
 
     <Fact>
     Public Sub J18_LocksNowAutoLocksAfterAWarningAndSavesTheTimes()
-        EntryTests.WithVault({ToolsTests.U("a", "u", "p")},
+        EntryTests.WithVault({ToolsTests.U("a", "u", "p", "a.gr")},
             Sub(form)
                 Ui.Answer(Of TimeSettingsForm)(Sub(f)
                                                    Ui.Find(Of NumericUpDown)(f, "_numMinutes").Value = 3
@@ -89,6 +89,15 @@ Public Class SecurityTests
                 Ui.Invoke(form, "ProcessCmdKey", New Message(), Keys.Control Or Keys.L)
                 Assert.Equal("", Ui.GetField(form, "_masterPassword"))
                 Assert.False(form.Visible)
+
+                ' An auto-lock while a new entry's duplicate prompt is open saves nothing over the vault.
+                StartTests.Login("abcd")
+                Ui.Invoke(form, "ShowWindow")
+                EntryTests.EntryDialog("_txtName", "b", "_txtWebsite", "a.gr", "_txtUsername", "u", "_txtPassword", "q")
+                Ui.Answer(Of DuplicateResolveForm)(Sub(f) Idle(form, 4))
+                EntryTests.Act(form, "BtnAdd_Click")
+                Assert.Equal("", Ui.GetField(form, "_masterPassword"))
+                Assert.Equal({"a"}, EntryTests.Names(EntryTests.Saved().Entries))
             End Sub)
     End Sub
 

@@ -197,7 +197,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub J12_QuickSearchCopiesTheUserThenThePasswordOnTheBalloonAndClearsBoth()
-        EntryTests.WithVault({U("a", "ann", "pa"), U("b", "bob", "pb")},
+        EntryTests.WithVault({U("a", "ann", "pa"), U("b", "bob", "pb"), U("c", "cid", "")},
             Sub(form)
                 QuickSearch(form, "BOB")
                 Assert.Equal("bob", Clipboard.GetText())
@@ -208,6 +208,11 @@ Public Class ToolsTests
                 Assert.True(Timer(form, "_clipboardTimer").Enabled)
                 Ui.Invoke(form, "ClipboardTimer_Tick", Nothing, EventArgs.Empty)
                 Assert.False(Clipboard.ContainsText())
+                ' A later user name without a password leaves no earlier password for the balloon.
+                QuickSearch(form, "BOB")
+                QuickSearch(form, "cid")
+                Ui.Invoke(form, "OnBalloonPasswordClick", Nothing, EventArgs.Empty)
+                Assert.Equal("cid", Clipboard.GetText())
             End Sub)
     End Sub
 
