@@ -162,9 +162,9 @@ Public Class EntryPrintDocument
         If String.IsNullOrEmpty(text) Then Return {""}
         Dim result As New List(Of String)
         Dim current As String = ""
-        ' Splitting on single spaces makes runs of spaces produce empty words, which are skipped.
-        ' Multiple spaces therefore collapse to one.
-        For Each word In text.Split(" "c)
+        ' Splitting on single spaces and line breaks makes runs of them produce empty words, which
+        ' are skipped. Multiple spaces and the lines of a note therefore collapse to one space.
+        For Each word In text.Split(" "c, ControlChars.Cr, ControlChars.Lf)
             If word = "" Then Continue For
             ' Αν η λέξη δεν χωρά ούτε από μόνη της → χαρακτήρα ανά χαρακτήρα
             If g.MeasureString(word, font).Width > width Then

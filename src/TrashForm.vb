@@ -340,12 +340,12 @@ Public Class TrashForm
     End Sub
 
     ''' <summary>
-    ''' Depth-first search over the whole subtree. Returns the first node whose tag equals `tag`, or
-    ''' Nothing. Tags are full paths, so at most one real folder node can match.
+    ''' Depth-first search over the whole subtree. Returns the first node whose tag equals `tag` in any
+    ''' letter case, or Nothing. Tags are full paths, so at most one real folder node can match.
     ''' </summary>
     Private Function FindNode(nodes As TreeNodeCollection, tag As String) As TreeNode
         For Each n As TreeNode In nodes
-            If CStr(n.Tag) = tag Then Return n
+            If String.Equals(CStr(n.Tag), tag, StringComparison.OrdinalIgnoreCase) Then Return n
             Dim found = FindNode(n.Nodes, tag)
             If found IsNot Nothing Then Return found
         Next

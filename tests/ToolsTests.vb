@@ -257,5 +257,9 @@ Public Class ToolsTests
                 Assert.All(pages, Sub(n) Assert.True(n >= 2))
                 Assert.Equal(2, pages.Count)
             End Sub)
+        ' A note of two lines wraps as words: a line break inside one printed line overprinted the next row.
+        Using bmp As New Bitmap(10, 10), g = Graphics.FromImage(bmp), f As New Font("Segoe UI", 8)
+            Assert.Equal({"α β"}, EntryPrintDocument.WrapLines(g, "α" & vbCrLf & "β", f, 500))
+        End Using
     End Sub
 End Class
