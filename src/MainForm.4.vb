@@ -415,6 +415,8 @@ Partial Public Class MainForm
     Private Sub Unlock(Optional showForm As Boolean = True, Optional isStartupUnlock As Boolean = False)
         If _unlockInProgress Then Return
         _unlockInProgress = True
+        ' This login serves any unlock left pending by a hidden start, so the next Show asks for none.
+        _pendingUnlock = False
         Try
             ' Cacher le formulaire pendant l'unlock pour éviter la fenêtre blanche
             ' laissée par Form.ShowDialog() au démarrage (le Form est en vue avant le LoginForm).

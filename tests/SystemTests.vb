@@ -133,6 +133,19 @@ Public Class SystemTests
                    ' Minimising needs a window manager to take effect (not under bare Xvfb), so only the tray's Show is taken here.
                    Ui.Invoke(form, "TrayShow_Click", Nothing, EventArgs.Empty)
                    Assert.True(form.Visible)
+                   ' Unlocked from the tray's own item, a hidden start asks for the password once, not again at the next Show.
+                   Dim hidden As New MainForm(True)
+                   hidden.Show()
+                   StartTests.Login("abcd")
+                   Ui.Invoke(hidden, "TrayUnlock_Click", Nothing, EventArgs.Empty)
+                   Dim asked = False
+                   Ui.Answer(Of LoginForm)(Sub(f)
+                                               asked = True
+                                               f.DialogResult = DialogResult.Cancel
+                                           End Sub)
+                   hidden.Close()
+                   Ui.Invoke(hidden, "TrayShow_Click", Nothing, EventArgs.Empty)
+                   Assert.True(hidden.Visible And Not asked)
                    Ui.Invoke(form, "MnuExit_Click", Nothing, EventArgs.Empty)
                    Assert.True(form.IsDisposed)
                End Sub)
