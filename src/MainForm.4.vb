@@ -385,9 +385,9 @@ Partial Public Class MainForm
         Dim remaining = TimeSpan.FromMinutes(_settings.AutoLockMinutes).Subtract(elapsed)
         ' Clamped at zero because the tick can land after the deadline, before the lock has run.
         If remaining.TotalSeconds < 0 Then remaining = TimeSpan.Zero
-        ' Prints only the minutes and seconds parts of the TimeSpan; for example 4 minutes 5
-        ' seconds left shows as 04:05.
-        _lblCountdown.Text = remaining.ToString("mm\:ss")
+        ' Prints the whole minutes and the seconds left; for example 4 minutes 5 seconds left shows
+        ' as 04:05, and 1 hour 25 minutes as 85:00.
+        _lblCountdown.Text = $"{Int(remaining.TotalMinutes):00}:{remaining.Seconds:00}"
         UpdateTrayTooltip()
     End Sub
 
@@ -403,7 +403,7 @@ Partial Public Class MainForm
             If remaining.TotalSeconds < 0 Then remaining = TimeSpan.Zero
             ' Same remaining time as the status label, so the tray hover text and the countdown
             ' agree.
-            _notifyIcon.Text = "fenriZa — " & remaining.ToString("mm\:ss")
+            _notifyIcon.Text = "fenriZa — " & $"{Int(remaining.TotalMinutes):00}:{remaining.Seconds:00}"
         Else
             _notifyIcon.Text = "fenriZa"
         End If

@@ -112,6 +112,10 @@ Public Class SecurityTests
                 Dim filter As New ActivityFilter(DirectCast(form, MainForm))
                 filter.PreFilterMessage(Message.Create(IntPtr.Zero, &HF, IntPtr.Zero, IntPtr.Zero))
                 Assert.True(DirectCast(Ui.GetField(form, "_lastActivity"), DateTime) < DateTime.Now.AddMinutes(-4))
+                ' A lock time of an hour or more counts down in whole minutes.
+                settings.AutoLockMinutes = 90
+                Idle(form, 4.8)
+                Assert.Matches("^85:1[12]$", Countdown(form))
                 settings.AutoLockEnabled = False
                 Idle(form, 60)
                 Assert.Equal("abcd", Ui.GetField(form, "_masterPassword"))
