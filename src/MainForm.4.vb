@@ -403,7 +403,7 @@ Partial Public Class MainForm
             If remaining.TotalSeconds < 0 Then remaining = TimeSpan.Zero
             ' Same remaining time as the status label, so the tray hover text and the countdown
             ' agree.
-            _notifyIcon.Text = "fenriZa — " & $"{Int(remaining.TotalMinutes):00}:{remaining.Seconds:00}"
+            _notifyIcon.Text = $"fenriZa — {Int(remaining.TotalMinutes):00}:{remaining.Seconds:00}"
         Else
             _notifyIcon.Text = "fenriZa"
         End If
