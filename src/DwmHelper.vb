@@ -4,12 +4,12 @@ Imports Microsoft.Win32
 Public Module DwmHelper
     Private Const DWMWA_USE_IMMERSIVE_DARK_MODE As Integer = 20
 
-    ' 设置标题栏暗黑模式（Windows API）
+    ' Sets dark mode on the title bar (Windows API)
     <DllImport("dwmapi.dll", PreserveSig:=False)>
     Private Sub DwmSetWindowAttribute(hwnd As IntPtr, attr As Integer, ByRef attrValue As Integer, attrSize As Integer)
     End Sub
 
-    ' 应用暗黑模式到窗体标题栏（Windows API）
+    ' Applies dark mode to the form's title bar (Windows API)
     Public Sub ApplyTitleBarTheme(frm As Form, useDarkMode As Boolean)
         ' With PreserveSig set to False, a failing HRESULT from DWM surfaces as an exception, so
         ' any failure is swallowed here and the title bar keeps its current styling.
@@ -17,12 +17,12 @@ Public Module DwmHelper
             ' DWM reads this attribute as a 4-byte integer boolean, so the flag becomes 1 or 0 and
             ' is passed by reference with its size.
             Dim darkModeValue As Integer = If(useDarkMode, 1, 0)
-            ' DWMWA_USE_IMMERSIVE_DARK_MODE — atributo índice (20)
+            ' DWMWA_USE_IMMERSIVE_DARK_MODE — attribute index (20)
             DwmSetWindowAttribute(frm.Handle, DWMWA_USE_IMMERSIVE_DARK_MODE, darkModeValue, Marshal.SizeOf(Of Integer)())
         Catch
         End Try
     End Sub
-    ' 判断当前是否为暗黑模式
+    ' Tells whether dark mode is currently on
     Public Function IsDarkTheme() As Boolean
 
         ' Returns the application's theme flag, not the system preference.

@@ -195,7 +195,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub ShowWindow()
-        ' si on est verrouillé, déverrouiller puis montrer
+        ' if locked, unlock and then show
         If _masterPassword = "" Then
             ' Unlock shows the form itself, so any pending unlock request is dropped here rather
             ' than running a second login.
@@ -297,7 +297,7 @@ Partial Public Class MainForm
             _notifyIcon.Dispose()
             _notifyIcon = Nothing
         End If
-        ' Appliquer une mise à jour en attente si l'utilisateur accepte
+        ' Apply a pending update if the user accepted it
         If _applyUpdateOnClose Then
             Dim stagingDir = UpdateService.ReadPendingMarker()
             If Not String.IsNullOrWhiteSpace(stagingDir) AndAlso System.IO.Directory.Exists(stagingDir) Then
@@ -331,7 +331,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub LockTimer_Tick(sender As Object, e As EventArgs)
-        UpdateCountdown()   ' toujours, indépendant de AutoLockEnabled
+        UpdateCountdown()   ' always, independent of AutoLockEnabled
         ' No lock check runs while a login dialog is open, while already locked, or when auto-lock
         ' is off.
         If _unlockInProgress OrElse _masterPassword = "" OrElse Not _settings.AutoLockEnabled Then Return
@@ -340,7 +340,7 @@ Partial Public Class MainForm
         ' the 0.5 warning window; at 5.0 or more idle minutes it reaches 0 or less and the vault
         ' locks.
         Dim remaining As Double = _settings.AutoLockMinutes - idleMinutes
-        ' Avertissement quand moins de 30 secondes (0,5 min) restantes
+        ' Warning when less than 30 seconds (0.5 min) remain
         If _settings.WarnBeforeLock AndAlso remaining > 0 AndAlso remaining <= 0.5 Then
             If Not _lockWarnShown Then
                 _lockWarnShown = True
@@ -418,14 +418,14 @@ Partial Public Class MainForm
         ' This login serves any unlock left pending by a hidden start, so the next Show asks for none.
         _pendingUnlock = False
         Try
-            ' Cacher le formulaire pendant l'unlock pour éviter la fenêtre blanche
-            ' laissée par Form.ShowDialog() au démarrage (le Form est en vue avant le LoginForm).
+            ' Hide the form during the unlock to avoid the blank window
+            ' left by Form.ShowDialog() at startup (the Form is shown before the LoginForm).
             Dim wasVisible = Me.Visible
             If wasVisible Then Me.Hide()
 
-            ' Premier lancement — aucun fichier vault
+            ' First run — no vault file
 
-            ' Proposer la restauration si le vault.bin est manquant
+            ' Offer a restore if vault.bin is missing
             If Not VaultService.VaultExists(Nothing) Then
                 Dim backup = BackupService.LatestBackup()
                 If backup IsNot Nothing AndAlso MessageBox.Show($"Δεν βρέθηκε το vault.bin. Να επαναφερθεί το πιο πρόσφατο αντίγραφο ασφαλείας ({BackupService.BackupDisplayName(backup)});", "Επαναφορά θόλου", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
@@ -483,7 +483,7 @@ Partial Public Class MainForm
                             MessageBox.Show("Λάθος κύριος κωδικός πρόσβασης. Δοκιμάστε ξανά.", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Catch ex As Exception
                             MessageBox.Show($"Σφάλμα ξεκλειδώματος θόλου: {ex.Message}", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                            ' Offrir la restauration si le vault.bin est corrompu
+                            ' Offer a restore if vault.bin is corrupt
                             Dim backup = BackupService.LatestBackup()
                             If backup IsNot Nothing AndAlso MessageBox.Show("Ο θόλος δεν μπόρεσε να διαβαστεί. Να επαναφερθεί το πιο πρόσφατο αντίγραφο ασφαλείας;", "Επαναφορά θόλου", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
                                 If BackupService.RestoreBackup(backup) Then

@@ -12,7 +12,7 @@ Imports NPOI.XSSF.UserModel
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    'Требуется для конструктора форм (.NET Core)
+    'Required by the form designer (.NET Core)
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents _lblStatus As Global.System.Windows.Forms.ToolStripStatusLabel
