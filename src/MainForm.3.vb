@@ -314,7 +314,7 @@ Partial Public Class MainForm
             .FinalizeLayout()
             .SelectTab(0)
 
-            ' Set dropdown menus for the new feature buttons.
+            ' Set dropdown menus for the buttons.
             .AttachDropDown(_btnRibbonDelete, _deleteCtx, True)
             .AttachDropDown(btnImportBig, _importCtx, True)
             .AttachDropDown(btnExportBig, _exportCtx, True)
@@ -466,8 +466,8 @@ Partial Public Class MainForm
         For Each item As ToolStripItem In ts.Items
             If item.Image IsNot Nothing Then item.ImageScaling = ToolStripItemImageScaling.None
             If TypeOf item Is ToolStripMenuItem Then
-                For Each sub1 As ToolStripItem In DirectCast(item, ToolStripMenuItem).DropDownItems
-                    If sub1.Image IsNot Nothing Then sub1.ImageScaling = ToolStripItemImageScaling.None
+                For Each subItem As ToolStripItem In DirectCast(item, ToolStripMenuItem).DropDownItems
+                    If subItem.Image IsNot Nothing Then subItem.ImageScaling = ToolStripItemImageScaling.None
                 Next
             End If
         Next

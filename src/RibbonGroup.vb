@@ -10,8 +10,8 @@ Public Class RibbonGroup
 	Public ReadOnly Tab As RibbonTab
 	Public ReadOnly Group As KryptonRibbonGroup
 	Public ReadOnly Lines As KryptonRibbonGroupLines
-	' AddRight = True  -> gehört nach rechts
-	' AddRight = False -> gehört nach links
+	' True  -> a big button (AddBigButton)
+	' False -> a small button (AddSmallButton)
 	Public ReadOnly Members As New List(Of KeyValuePair(Of Boolean, RibbonButton))
 
 	''' <summary>
@@ -23,37 +23,37 @@ Public Class RibbonGroup
 		Me.Lines = lines
 	End Sub
 	''' <summary>
-	''' Ordnet die Group.Items basierend auf Members und LayoutMode neu an.
+	''' Rearranges Group.Items based on Members and LayoutMode.
 	''' </summary>
 	Public Sub Arrange(mode As RibbonLayoutMode)
 		If Group Is Nothing Then Exit Sub
 		' Clearing first makes each call rebuild the group instead of appending. A mode not
 		' handled below leaves the group empty.
 		Group.Items.Clear()
-		' Alle Container + Buttons einsammeln (nur Buttons, keine Lines)
-		Dim ancor = Members.Where(Function(m) m.Key).Select(Function(m) m.Value.Inner).ToArray
-		Dim pflicht = Members.Where(Function(m) Not m.Key).Select(Function(m) m.Value.Inner).ToList
-		' Jetzt nach Layout anordnen
+		' Collect all containers + buttons (buttons only, no Lines)
+		Dim bigButtons = Members.Where(Function(m) m.Key).Select(Function(m) m.Value.Inner).ToArray
+		Dim smallButtons = Members.Where(Function(m) Not m.Key).Select(Function(m) m.Value.Inner).ToList
+		' Now arrange by layout
 		Select Case mode
 			' With 2 right and 3 left buttons this gives one Lines holding both right buttons,
 			' then three single-button Lines.
 			Case RibbonLayoutMode.ClassicOffice
-				' Erst alle rechts
-				If ancor.Length > 0 Then
-					Group.Items.Add(MakeLines(ancor))
+				' First all the big ones
+				If bigButtons.Length > 0 Then
+					Group.Items.Add(MakeLines(bigButtons))
 				End If
-				' Dann links, jeweils neue Line (einspaltig)
-				For Each b In pflicht
+				' Then the small ones, each in a new Line (single column)
+				For Each b In smallButtons
 					Group.Items.Add(MakeLines({b}))
 				Next
 			Case RibbonLayoutMode.SameLine
-				Group.Items.Add(MakeLines([ancor].Concat(pflicht).ToArray))
+				Group.Items.Add(MakeLines(bigButtons.Concat(smallButtons).ToArray))
 
 			Case RibbonLayoutMode.EqualWidth
 				' Gives the same single Lines as SameLine.
-				Group.Items.Add(MakeLines([ancor].Concat(pflicht).ToArray))
+				Group.Items.Add(MakeLines(bigButtons.Concat(smallButtons).ToArray))
 			Case RibbonLayoutMode.Grid2xN
-				Dim all = [ancor].Concat(pflicht).ToArray
+				Dim all = bigButtons.Concat(smallButtons).ToArray
 				' Chunks of two: 5 buttons give Lines of 2, 2 and 1 in that order.
 				For i = 0 To all.Length - 1 Step 2
 					Group.Items.Add(MakeLines(all.Skip(i).Take(2).ToArray))
