@@ -87,12 +87,12 @@ Partial Public Class MainForm
         }
 
         ' Build the split panels programmatically and move the grid into them
-        Dim sw = Math.Max(FolderPanelMinWidth, Math.Min(_settings.FolderPanelWidth, 500))
+        Dim panelWidth = Math.Max(FolderPanelMinWidth, Math.Min(_settings.FolderPanelWidth, 500))
         ' The saved width was clamped to 60–500 just above, so a stored 20 becomes 60 and a stored
         ' 900 becomes 500.
         _pnlFolders = New Panel With {
             .Dock = DockStyle.Left,
-            .Width = sw,
+            .Width = panelWidth,
             .MinimumSize = New Size(FolderPanelMinWidth, 0)
         }
         _pnlFolders.Controls.Add(_treeFolders)
@@ -100,7 +100,7 @@ Partial Public Class MainForm
         _splitBar = New Panel With {
             .Name = "_splitBar",
             .Dock = DockStyle.Left,
-            .Width = 6,
+            .Width = SplitBarWidth,
             .Cursor = Cursors.VSplit
         }
         AddHandler _splitBar.MouseDown, AddressOf SplitBar_MouseDown
@@ -179,7 +179,7 @@ Partial Public Class MainForm
             Dim deltaX As Integer = Control.MousePosition.X - _splitDragStartX
             ' The 6 is the bar's width: an 800-pixel host allows at most 800 - 200 - 6 = 594, and
             ' a host narrower than 266 still allows the 60-pixel minimum.
-            Dim maxW = Math.Max(FolderPanelMinWidth, _pnlSplitHost.ClientSize.Width - GridPanelMinWidth - 6)
+            Dim maxW = Math.Max(FolderPanelMinWidth, _pnlSplitHost.ClientSize.Width - GridPanelMinWidth - SplitBarWidth)
             ' Width at press time plus the pointer's travel, clamped: starting at 200 and moving
             ' 500 right gives 700, cut back to 594 in an 800-pixel host.
             Dim newW = Math.Max(FolderPanelMinWidth, Math.Min(maxW, _splitDragStartWidth + deltaX))
@@ -521,8 +521,7 @@ Partial Public Class MainForm
 
         ' The entries' and the vault's folders are offered here; the first source is handed to the
         ' picker with them.
-        Dim allFolders As List(Of String) = GetFolderList()
-        Using picker As New FolderPickerForm(allFolders, sources(0))
+        Using picker As New FolderPickerForm(GetFolderList(), sources(0))
             If picker.ShowDialog(Me) <> DialogResult.OK Then Return
             Dim newFolder As String = picker.SelectedFolder
 

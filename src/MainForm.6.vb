@@ -233,8 +233,7 @@ Partial Public Class MainForm
 
         ' Payload format is "tree:" plus the paths joined with "|", for example
         ' "tree:Work|Home/Bank". The drop handlers split it on the same character.
-        Dim dragData As String = "tree:" & String.Join("|", paths)
-        _treeFolders.DoDragDrop(dragData, DragDropEffects.Move)
+        _treeFolders.DoDragDrop("tree:" & String.Join("|", paths), DragDropEffects.Move)
     End Sub
 
 #End Region
@@ -264,13 +263,13 @@ Partial Public Class MainForm
             ' Inside the 24-pixel band at the top, one scroll step is added for every 8 pixels of
             ' depth. Example: pt.Y = 5 gives (24-5)\8+1 = 3 calls to ScrollTreeView(0).
             For i = 1 To (24 - pt.Y) \ 8 + 1
-                ScrollTreeView(0)
+                ScrollTreeView(SB_LINEUP)
             Next
         ElseIf pt.Y > _treeFolders.ClientSize.Height - 24 Then
             ' Mirror case at the bottom edge. With a client height of 200 and pt.Y = 190,
             ' (190-176)\8+1 = 2 calls to ScrollTreeView(1).
             For i = 1 To (pt.Y - (_treeFolders.ClientSize.Height - 24)) \ 8 + 1
-                ScrollTreeView(1)
+                ScrollTreeView(SB_LINEDOWN)
             Next
         End If
 
@@ -286,7 +285,7 @@ Partial Public Class MainForm
 
         ' The If() turns missing text data into an empty string, so the prefix tests below never
         ' see Nothing.
-        Dim dragFmt As String = If(CStr(e.Data.GetData(DataFormats.Text)), "")
+        Dim dragText As String = If(CStr(e.Data.GetData(DataFormats.Text)), "")
         Dim targetTag As String = CStr(targetNode.Tag)
 
         ' Δεν επιτρέπονται drops στα «Όλοι τα passwords»/Αγαπημένα/Καλάθι/Αφακέλωτα
@@ -302,8 +301,8 @@ Partial Public Class MainForm
         Dim blocked As Boolean = False
         ' Every dragged source is checked against the target. One blocked source refuses the whole
         ' drop here.
-        If dragFmt.StartsWith("tree:", StringComparison.Ordinal) Then
-            Dim sources As String() = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
+        If dragText.StartsWith("tree:", StringComparison.Ordinal) Then
+            Dim sources As String() = dragText.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
             For Each src In sources
                 If IsFolderMoveBlocked(src, targetTag) Then
                     blocked = True
@@ -356,9 +355,9 @@ Partial Public Class MainForm
             End If
             SetStatus(statusText)
 
-        ElseIf dragFmt.StartsWith("grid:", StringComparison.Ordinal) Then
+        ElseIf dragText.StartsWith("grid:", StringComparison.Ordinal) Then
             ' Entry drags are previewed by name or count only. No blocking check applies to them.
-            Dim ids As String() = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim ids As String() = dragText.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
             If ids.Length = 1 Then
                 Dim entry = _entries.FirstOrDefault(Function(x) x.Id = ids(0))
                 If entry IsNot Nothing Then
@@ -406,17 +405,17 @@ Partial Public Class MainForm
         If String.IsNullOrEmpty(targetTag) OrElse targetTag = "all" OrElse targetTag = "favorites" OrElse
         targetTag = "trash" OrElse targetTag = "uncategorized" Then Exit Sub
 
-        Dim dragFmt As String = If(CStr(e.Data.GetData(DataFormats.Text)), "")
+        Dim dragText As String = If(CStr(e.Data.GetData(DataFormats.Text)), "")
 
-        If dragFmt.StartsWith("tree:", StringComparison.Ordinal) Then
-            Dim sources = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries).ToList()
+        If dragText.StartsWith("tree:", StringComparison.Ordinal) Then
+            Dim sources = dragText.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries).ToList()
             MoveFoldersToFolder(sources, targetTag)
             ' The selected paths were just rewritten, so the selection set is emptied rather than
             ' left pointing at old paths.
             _treeSelectedTags.Clear()
 
-        ElseIf dragFmt.StartsWith("grid:", StringComparison.Ordinal) Then
-            Dim ids = dragFmt.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
+        ElseIf dragText.StartsWith("grid:", StringComparison.Ordinal) Then
+            Dim ids = dragText.Substring(5).Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
             ' Entries already in the target folder are skipped inside MoveEntriesToFolder.
             MoveEntriesToFolder(ids, targetTag)
 

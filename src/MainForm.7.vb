@@ -20,7 +20,7 @@ Partial Public Class MainForm
         ' "Work", the folders "work" and "Work/Mail" match, but "Workshop" does not, because of
         ' the "/" suffix.
         Dim entryCount = 0
-        Dim survivingSubFolders As New List(Of String)
+        Dim affectedSubFolders As New List(Of String)
         For Each p In paths
             For Each ent In _entries
                 Dim fl = If(ent.Folder, "")
@@ -32,7 +32,7 @@ Partial Public Class MainForm
             ' is not included.
             For Each fd In _vaultFolders
                 If fd.StartsWith(p & "/", StringComparison.OrdinalIgnoreCase) Then
-                    survivingSubFolders.Add(fd)
+                    affectedSubFolders.Add(fd)
                 End If
             Next
         Next
@@ -43,13 +43,13 @@ Partial Public Class MainForm
             msg = $"Ο φάκελος «{paths(0)}» θα μεταφερθεί στον κάδο ανακύκλωσης."
             If mode = 1 AndAlso entryCount > 0 Then msg &= vbCrLf & $"Θα μεταφερθούν επίσης οι {entryCount} εγγραφές του."
             If mode = 2 AndAlso entryCount > 0 Then msg &= vbCrLf & $"Οι {entryCount} εγγραφές του θα παραμείνουν στο θόλο χωρίς φάκελο."
-            If survivingSubFolders.Count > 0 Then msg &= vbCrLf & $"Θα μεταφερθούν επίσης {survivingSubFolders.Count} υποφάκελοι."
+            If affectedSubFolders.Count > 0 Then msg &= vbCrLf & $"Θα μεταφερθούν επίσης {affectedSubFolders.Count} υποφάκελοι."
             msg &= vbCrLf & "Συνέχεια;"
         Else
             msg = $"Οι {paths.Count} φάκελοι θα μεταφερθούν στον κάδο ανακύκλωσης."
             If mode = 1 AndAlso entryCount > 0 Then msg &= vbCrLf & $"Θα μεταφερθούν επίσης οι {entryCount} εγγραφές."
             If mode = 2 AndAlso entryCount > 0 Then msg &= vbCrLf & $"Οι {entryCount} εγγραφές τους θα παραμείνουν στο θόλο χωρίς φάκελο."
-            If survivingSubFolders.Count > 0 Then msg &= vbCrLf & $"Θα μεταφερθούν επίσης {survivingSubFolders.Count} υποφάκελοι."
+            If affectedSubFolders.Count > 0 Then msg &= vbCrLf & $"Θα μεταφερθούν επίσης {affectedSubFolders.Count} υποφάκελοι."
             msg &= vbCrLf & "Συνέχεια;"
         End If
         ' Any answer but Yes, including closing the box, returns before anything is modified.

@@ -198,8 +198,8 @@ Partial Public Class MainForm
     ''' </summary>
     Friend Shared Sub RunShortcutFromArgs(args As String())
         Dim ok = True
-        For Each a In args
-            Select Case a.ToLowerInvariant()
+        For Each arg In args
+            Select Case arg.ToLowerInvariant()
                 Case "--shortcut-create-menu-current" : ok = DoCreateMenuShortcut(False) And ok
                 Case "--shortcut-create-menu-all" : ok = DoCreateMenuShortcut(True) And ok
                 Case "--shortcut-create-startup-current" : ok = DoCreateStartupShortcut(False) And ok
