@@ -191,23 +191,21 @@ Handles _btnFormBack.Click, _btnControlBack.Click,
             ' Grid children are read by name: InitializeComponent adds them last-docked first, so
             ' the header sits on top of the two rows. The Count checks only guard against missing
             ' children.
-            Dim pnlH = pnlHeader
             ' The header uses the control colours, matching GridHeaderBack and GridHeaderFore in
             ' BuildThemeColors.
-            pnlH.BackColor = _controlBack
-            If pnlH.Controls.Count > 0 Then
-                CType(pnlH.Controls(0), Label).ForeColor = _controlFore
+            pnlHeader.BackColor = _controlBack
+            If pnlHeader.Controls.Count > 0 Then
+                CType(pnlHeader.Controls(0), Label).ForeColor = _controlFore
             End If
         End If
         If _pnlPreviewGrid.Controls.Count > 1 Then
             lblRow.ForeColor = _gridFore
         End If
         If _pnlPreviewGrid.Controls.Count > 2 Then
-            Dim row2 = lblRow2
             ' The second row shows the alternate-row look: control background with grid text, as
             ' GridAltRow gets _controlBack.
-            row2.BackColor = _controlBack
-            row2.ForeColor = _gridFore
+            lblRow2.BackColor = _controlBack
+            lblRow2.ForeColor = _gridFore
         End If
     End Sub
 

@@ -170,7 +170,7 @@ Public Class VaultService
         End Using
     End Function
 
-    Private Shared Function DeriveKey(masterPassword As String, salt As Byte(), Optional iterationCount As Integer = 100000) As Byte()
+    Private Shared Function DeriveKey(masterPassword As String, salt As Byte(), Optional iterationCount As Integer = Iterations) As Byte()
         ' PBKDF2 with HMAC-SHA256 over the UTF-8 password bytes; the same password, salt and count
         ' always give the same 32-byte key, which lets LoadVault reproduce the key used at save
         ' time.

@@ -311,18 +311,18 @@ Partial Public Class VaultViewerForm
             ' Η σχετική διαδρομή κάτω από τον πηγαίο φάκελο διατηρείται
             ' κάτω από τον φάκελο προορισμού.
             Dim toRestore As New List(Of VaultEntry)
-            For Each e2 In all
+            For Each entry In all
                 ' Cuts the source prefix and the slash after it. For example, with prev "Work" and
                 ' folder "Work/Mail/Old", relative becomes "Mail/Old"; an entry directly in "Work"
                 ' gets "".
-                Dim relative = If(prev = "", e2.Folder, e2.Folder.Substring(prev.Length).TrimStart("/"c))
+                Dim relative = If(prev = "", entry.Folder, entry.Folder.Substring(prev.Length).TrimStart("/"c))
                 ' Continuing the example with target "Archive": "Mail/Old" becomes
                 ' "Archive/Mail/Old", and an entry directly in "Work" goes to "Archive". With the
                 ' root as target, "Mail/Old" stays "Mail/Old".
                 Dim actual = If(relative = "", target, If(target = "", relative, target & "/" & relative))
                 ' Each entry is cloned one at a time because each clone can get a different
                 ' folder.
-                toRestore.Add(CloneOne(e2, actual))
+                toRestore.Add(CloneOne(entry, actual))
             Next
             DoRestore(toRestore, "Φάκελος «" & prev & "» σε άλλο: " &
                                  If(target = "", "(ρίζα)", target))
@@ -400,10 +400,10 @@ Partial Public Class VaultViewerForm
             msg = DuplicateHelper.ReportText(result)
             ' Φάκελοι που δημιουργήθηκαν (όσοι δεν υπήρχαν πριν στη βάση)
             Dim newFolders As New List(Of String)
-            For Each ev In entries
+            For Each entry In entries
                 ' Null folders become "" and are trimmed, and root-level entries add nothing to
                 ' the list.
-                Dim f = If(ev.Folder, "").Trim()
+                Dim f = If(entry.Folder, "").Trim()
                 ' Folders are compared case-insensitively with the old list and with those already
                 ' collected, so "Mail" and "mail" are reported once. Only full entry paths are
                 ' compared; parent segments such as "Archive" in "Archive/Mail" are not listed on
@@ -530,13 +530,12 @@ Partial Public Class VaultViewerForm
     Private Function GetBackupFolders() As List(Of String)
         ' Blank folders are dropped. Names that differ only in case are merged; Distinct keeps the
         ' first one found in entry order.
-        Dim list = _data.Entries _
+        Return _data.Entries _
             .Where(Function(e) Not String.IsNullOrWhiteSpace(e.Folder)) _
             .Select(Function(e) e.Folder.Trim()) _
             .Distinct(StringComparer.OrdinalIgnoreCase) _
             .OrderBy(Function(f) f, StringComparer.OrdinalIgnoreCase) _
             .ToList()
-        Return list
     End Function
 
     Private Sub AddFolderPath(nodes As TreeNodeCollection, path As String)
