@@ -299,7 +299,7 @@ Public Module ThemeManager
 
         Dim c As New ThemeColors
 
-        Dim mainBack = pal.GetBackColor1(PaletteBackStyle.FormClient, ps)
+        Dim mainBack = pal.GetBackColor1(PaletteBackStyle.FormMain, ps)
         Dim ctrlBack = pal.GetBackColor1(PaletteBackStyle.ControlClient, ps)
         Dim ctrlFore = pal.GetContentShortTextColor1(PaletteContentStyle.LabelNormalPanel, ps)
         ' The accent is first taken from the pressed PanelClient background. If that is
@@ -332,24 +332,24 @@ Public Module ThemeManager
         ' used.
         c.AccentFore = If(IsLight(c.Accent), Color.Black, Color.White)
 
-        c.GridBack = Valid(pal.GetBackColor1(PaletteBackStyle.GridBackSheet, ps), fallback.GridBack)
-        c.GridFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.GridDataCellPlain, ps), fallback.GridFore)
-        c.GridHeaderBack = Valid(pal.GetBackColor1(PaletteBackStyle.GridBackFixedSheet, ps), fallback.GridHeaderBack)
-        c.GridHeaderFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.GridHeaderColumnPlain, ps), fallback.GridHeaderFore)
+        c.GridBack = Valid(pal.GetBackColor1(PaletteBackStyle.GridBackgroundSheet, ps), fallback.GridBack)
+        c.GridFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.GridDataCellSheet, ps), fallback.GridFore)
+        c.GridHeaderBack = Valid(pal.GetBackColor1(PaletteBackStyle.GridHeaderColumnSheet, ps), fallback.GridHeaderBack)
+        c.GridHeaderFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.GridHeaderColumnSheet, ps), fallback.GridHeaderFore)
 
         ' Grid selection reuses the accent pair, so selected cells always match the accent.
         c.GridSelectionBack = c.Accent
         c.GridSelectionFore = c.AccentFore
-        c.GridBorderColor = Valid(pal.GetBorderColor1(PaletteBorderStyle.StatusStrip, ps), ControlPaint.Dark(c.ControlBack, 0.1F))
+        c.GridBorderColor = Valid(pal.GetBorderColor1(PaletteBorderStyle.GridDataCellSheet, ps), ControlPaint.Dark(c.ControlBack, 0.1F))
         ' Alternate rows are a 4% tint of the grid background, darker on light themes and lighter
         ' on dark ones. The per-mode block below may replace this value.
         c.GridAltRow = Tint(c.GridBack, isDark, 0.04F)
 
         c.MenuBack = Valid(pal.GetBackColor1(PaletteBackStyle.ButtonStandalone, ps), fallback.MenuBack)
-        c.MenuFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.LabelToolbar, ps), fallback.MenuFore)
+        c.MenuFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.ContextMenuItemTextStandard, ps), fallback.MenuFore)
         ' When the palette gives nothing usable, the highlight is a strong 40% tint of the menu
         ' background, lighter on dark themes.
-        c.MenuHighlight = Valid(pal.GetBackColor1(PaletteBackStyle.InputButtonStandalone, ps), Tint(c.MenuBack, isDark, 0.4F))
+        c.MenuHighlight = Valid(pal.GetBackColor1(PaletteBackStyle.ContextMenuItemHighlight, ps), Tint(c.MenuBack, isDark, 0.4F))
         c.MenuBorder = Valid(pal.GetBorderColor1(PaletteBorderStyle.ButtonStandalone, ps), ControlPaint.Dark(c.MenuBack, 0.3F))
 
         ' The status bar follows the form background and control text here. The custom set built
@@ -358,7 +358,7 @@ Public Module ThemeManager
         c.StatusFore = c.ControlFore
 
         c.TextBoxBack = Valid(pal.GetBackColor1(PaletteBackStyle.InputControlStandalone, ps), fallback.TextBoxBack)
-        c.TextBoxFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.LabelMonthCalendar, ps), fallback.TextBoxFore)
+        c.TextBoxFore = Valid(pal.GetContentShortTextColor1(PaletteContentStyle.InputControlStandalone, ps), fallback.TextBoxFore)
         c.TextBoxBorder = Valid(pal.GetBorderColor1(PaletteBorderStyle.InputControlStandalone, ps), ControlPaint.Dark(c.ControlBack, 0.2F))
 
         c.LabelFore = c.ControlFore
@@ -371,7 +371,7 @@ Public Module ThemeManager
         c.PopupBack = c.MenuBack
         c.PopupBorder = c.MenuBorder
         c.PopupSelected = c.MenuHighlight
-        c.SeparatorColor = Valid(pal.GetBorderColor1(PaletteBorderStyle.ControlStrong, ps), ControlPaint.Dark(c.ControlBack, 0.2F))
+        c.SeparatorColor = Valid(pal.GetBorderColor1(PaletteBorderStyle.SeparatorHighProfile, ps), ControlPaint.Dark(c.ControlBack, 0.2F))
 
         c.PanelBack = c.ControlBack
         c.GroupBoxFore = c.ControlFore

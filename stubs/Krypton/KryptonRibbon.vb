@@ -160,7 +160,7 @@ Namespace Krypton.Ribbon
             Dim pal = KryptonManager.CurrentGlobalPalette
             Dim g = e.Graphics
             Dim tab = If(_selected, RibbonTabs.FirstOrDefault())
-            Dim border As New Pen(pal.GetBorderColor1(PaletteBorderStyle.ControlStrong, PaletteState.Normal))
+            Dim border As New Pen(pal.GetBorderColor1(PaletteBorderStyle.SeparatorHighProfile, PaletteState.Normal))
             g.Clear(pal.FormBack)
             Using back As New SolidBrush(pal.ControlBack)
                 g.FillRectangle(back, 0, TabH, Width, Height - TabH)

@@ -25,31 +25,31 @@ Namespace Krypton.Toolkit
     End Enum
 
     Public Enum PaletteBackStyle
-        FormClient
+        FormMain
         ControlClient
         PanelClient
         ButtonCommand
         ButtonStandalone
-        InputButtonStandalone
+        ContextMenuItemHighlight
         InputControlStandalone
-        GridBackSheet
-        GridBackFixedSheet
+        GridBackgroundSheet
+        GridHeaderColumnSheet
     End Enum
 
     Public Enum PaletteContentStyle
         LabelNormalPanel
-        LabelToolbar
-        LabelMonthCalendar
+        ContextMenuItemTextStandard
+        InputControlStandalone
         ButtonStandalone
-        GridDataCellPlain
-        GridHeaderColumnPlain
+        GridDataCellSheet
+        GridHeaderColumnSheet
     End Enum
 
     Public Enum PaletteBorderStyle
-        StatusStrip
+        GridDataCellSheet
         ButtonStandalone
         InputControlStandalone
-        ControlStrong
+        SeparatorHighProfile
     End Enum
 
     ''' <summary>
@@ -74,10 +74,10 @@ Namespace Krypton.Toolkit
         Public Function GetBackColor1(style As PaletteBackStyle, state As PaletteState) As Color
             Dim c As Color
             Select Case style
-                Case PaletteBackStyle.FormClient : c = FormBack
+                Case PaletteBackStyle.FormMain : c = FormBack
                 Case PaletteBackStyle.ButtonCommand : Return Accent
-                Case PaletteBackStyle.ButtonStandalone, PaletteBackStyle.GridBackFixedSheet : c = Mix(ControlBack, FormBack, 0.5F)
-                Case PaletteBackStyle.InputButtonStandalone : c = Mix(ControlBack, Accent, 0.3F)
+                Case PaletteBackStyle.ButtonStandalone, PaletteBackStyle.GridHeaderColumnSheet : c = Mix(ControlBack, FormBack, 0.5F)
+                Case PaletteBackStyle.ContextMenuItemHighlight : c = Mix(ControlBack, Accent, 0.3F)
                 Case Else : c = ControlBack
             End Select
             ' Pressed shows the accent, so it always differs from the normal background.
@@ -89,7 +89,7 @@ Namespace Krypton.Toolkit
         End Function
 
         Public Function GetBorderColor1(style As PaletteBorderStyle, state As PaletteState) As Color
-            Return Mix(ControlBack, Text, If(style = PaletteBorderStyle.ControlStrong, 0.45F, 0.25F))
+            Return Mix(ControlBack, Text, If(style = PaletteBorderStyle.SeparatorHighProfile, 0.45F, 0.25F))
         End Function
     End Class
 
