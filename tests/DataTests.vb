@@ -1,7 +1,7 @@
 Imports System.Xml.Linq
 Imports NPOI.SS.UserModel
 
-''' <summary>J13-J15 and J19 through MainForm's ribbon items and the dialogs they open, then the rules they rest on.</summary>
+''' <summary>Import, export, bookmarks and backups through MainForm's ribbon items and the dialogs they open, then the rules they rest on.</summary>
 Public Class DataTests
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "fenriZa-tests", Guid.NewGuid().ToString("N"))
 
@@ -31,7 +31,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub J13_ImportsFromEachSourceOfTheRibbonSkippingWhatTheVaultHas()
+    Public Sub ImportsFromEachSourceOfTheRibbonSkippingWhatTheVaultHas()
         Dim files = {
             Put("chrome.csv", "name,url,username,password,note" & vbLf & "Χρ,https://chrome.gr,c,p,σ" & vbLf & "Ίδιο,https://www.Α.gr/,U,x," & vbLf),
             Put("firefox.csv", "url,username,password,httpRealm,formSubmitURL,guid,timeCreated" & vbLf & "https://fox.gr,f,p,,,{1},1" & vbLf),
@@ -75,7 +75,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub J14_ExportsEachRibbonFormatAndTheFilesReadBack()
+    Public Sub ExportsEachRibbonFormatAndTheFilesReadBack()
         EntryTests.WithVault({New VaultEntry With {.Name = "Τράπεζα", .Website = "https://bank.gr", .Username = "giorgos", .Password = "π,""1", .Folder = "Οικ"}},
             Sub(form)
                 ' Typed without an extension: each item's dialog and EnsureExtension add its own.
@@ -118,7 +118,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub J15_ImportsBookmarksIntoFoldersSkippingKnownSitesAndExportsTheEntries()
+    Public Sub ImportsBookmarksIntoFoldersSkippingKnownSitesAndExportsTheEntries()
         Dim html = "<!DOCTYPE NETSCAPE-Bookmark-file-1>" & vbLf & "<DL><p>" & vbLf &
                    "<DT><H3>Εργασία</H3>" & vbLf & "<DL><p>" & vbLf & "<DT><A HREF=""https://mail.gr"">Mail</A>" & vbLf &
                    "<DT><H3>Τράπεζες</H3>" & vbLf & "<DL><p><DT><A HREF=""https://bank.gr/"">Τράπεζα</A></DL><p>" & vbLf & "</DL><p>" & vbLf &
@@ -144,7 +144,7 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub J19_BackupsAreTakenBeforeSavesListedViewedCopiedFromAndRestored()
+    Public Sub BackupsAreTakenBeforeSavesListedViewedCopiedFromAndRestored()
         Dim count = 0, copied As String() = Nothing
         EntryTests.WithVault({EntryTests.E("Α", "Φ"), EntryTests.E("Γ", "Φ/Υ"), EntryTests.E("Β")},
             Sub(form)

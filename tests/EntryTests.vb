@@ -1,4 +1,4 @@
-''' <summary>J2-J5 through MainForm and its dialogs, then the duplicate rules they rest on.</summary>
+''' <summary>Adding, editing, deleting and the recycle bin through MainForm and its dialogs, then the duplicate rules they rest on.</summary>
 Public Class EntryTests
     ''' <summary>An unlocked, shown MainForm over a new vault holding these entries and folders.</summary>
     Friend Shared Function Open(entries As VaultEntry(), ParamArray folders As String()) As MainForm
@@ -72,7 +72,7 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub J2_AddsAnEntryAndMergesADuplicateKeepingItsFolder()
+    Public Sub AddsAnEntryAndMergesADuplicateKeepingItsFolder()
         WithVault({}, Sub(form)
                           EntryDialog("_txtName", "Τράπεζα", "_txtWebsite", "https://www.bank.gr/", "_txtUsername", "Γιάννης",
                                       "_txtPassword", "π1", "_txtNotes", "σημ", "_txtFolder", "Φ", "_chkFavorite", "1")
@@ -92,7 +92,7 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub J3_EditsAndRollsBackAnEditThatMadeADuplicate()
+    Public Sub EditsAndRollsBackAnEditThatMadeADuplicate()
         WithVault({E("Α"), E("Β", "Φ", True)},
                   Sub(form)
                       Pick(form, "Β")
@@ -112,7 +112,7 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub J4_MovesEntriesToTheBinAskingForTwoOrMore()
+    Public Sub MovesEntriesToTheBinAskingForTwoOrMore()
         WithVault({E("Α"), E("Β"), E("Γ")},
                   Sub(form)
                       Pick(form, "Α")
@@ -137,7 +137,7 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub J5_RecycleBinRestoresAndDeletesEntriesAndFoldersAndEmpties()
+    Public Sub RecycleBinRestoresAndDeletesEntriesAndFoldersAndEmpties()
         WithVault({E("Α")},
                   Sub(form)
                       DirectCast(Ui.GetField(form, "_deleted"), List(Of VaultEntry)).AddRange({E("Χ", "Παλιά"), E("Υ"), E("Ζ"), E("Ω")})

@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Reflection
 Imports fenriZa.Tests.EntryTests
 
-''' <summary>J6 and J7 through MainForm's tree, grid and dialogs, then the folder rules they rest on.</summary>
+''' <summary>Folders and the tree's filters through MainForm's tree, grid and dialogs, then the folder rules they rest on.</summary>
 Public Class FolderTests
     Private Shared Function Tree(form As MainForm) As TreeView
         Return DirectCast(Ui.GetField(form, "_treeFolders"), TreeView)
@@ -57,7 +57,7 @@ Public Class FolderTests
     End Function
 
     <Fact>
-    Public Sub J6_FoldersAreMadeRenamedMovedGoneToAndDeleted()
+    Public Sub FoldersAreMadeRenamedMovedGoneToAndDeleted()
         WithVault({E("Α", "Εργασία"), E("Β", "Εργασία/Mail"), E("Γ", "Σπίτι"), E("Δ")},
                   Sub(form)
                       ClickNode(form, "all")
@@ -98,7 +98,7 @@ Public Class FolderTests
     End Sub
 
     <Fact>
-    Public Sub J7_TreeNodesSearchAndCountFilterTheGrid()
+    Public Sub TreeNodesSearchAndCountFilterTheGrid()
         Dim bank = E("Δ", "Σπίτι/Τράπεζα")
         bank.Website = "bank.gr"
         WithVault({E("Α", "Εργασία", True), E("Β", "Εργασία"), E("Γ"), E("Ε", "Σπίτι"), bank},

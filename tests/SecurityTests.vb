@@ -1,4 +1,4 @@
-''' <summary>J17 and J18 through MainForm and its dialogs, then the rules they rest on.</summary>
+''' <summary>The master password change and the lock through MainForm and its dialogs, then the rules they rest on.</summary>
 Public Class SecurityTests
     Private Shared Sub ChangePassword(current As String, newPassword As String, confirm As String)
         Ui.Answer(Of ChangePasswordForm)(Sub(f)
@@ -19,7 +19,7 @@ Public Class SecurityTests
     End Function
 
     <Fact>
-    Public Sub J17_ChangesTheMasterPasswordAndReencryptsTheVault()
+    Public Sub ChangesTheMasterPasswordAndReencryptsTheVault()
         EntryTests.WithVault({ToolsTests.U("a", "u", "p")},
             Sub(form)
                 ChangePassword("abcd", "wxyz", "wxyz")
@@ -59,7 +59,7 @@ Public Class SecurityTests
     End Sub
 
     <Fact>
-    Public Sub J18_LocksNowAutoLocksAfterAWarningAndSavesTheTimes()
+    Public Sub LocksNowAutoLocksAfterAWarningAndSavesTheTimes()
         EntryTests.WithVault({ToolsTests.U("a", "u", "p", "a.gr")},
             Sub(form)
                 Ui.Answer(Of TimeSettingsForm)(Sub(f)

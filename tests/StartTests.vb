@@ -8,7 +8,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J1_FirstStartCreatesTheVaultAndLaterStartsUnlockIt()
+    Public Sub FirstStartCreatesTheVaultAndLaterStartsUnlockIt()
         Ui.Run(Sub()
                    Using form As New MainForm()
                        Login("abc", "abc")

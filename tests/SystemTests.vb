@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' J22-J25: shortcuts, manual and About, the tray icon, one instance; the command line and the
+''' Shortcuts, manual and About, the tray icon, one instance; the command line and the
 ''' second start through real processes of a copy of the program.
 ''' </summary>
 Public Class SystemTests
@@ -59,7 +59,7 @@ Public Class SystemTests
     End Function
 
     <Fact>
-    Public Sub J22_EachShortcutButtonAndSwitchSaysThePlaceIsMissingAndWritesNothing()
+    Public Sub EachShortcutButtonAndSwitchSaysThePlaceIsMissingAndWritesNothing()
         Ui.Run(Sub()
                    Using form As New MainForm()
                        Ui.Answer(Of ShortcutsForm)(Sub(f)
@@ -97,7 +97,7 @@ Public Class SystemTests
     End Sub
 
     <Fact>
-    Public Sub J23_ManualSaysWhenMissingAndAboutShowsTheVersion()
+    Public Sub ManualSaysWhenMissingAndAboutShowsTheVersion()
         Ui.Run(Sub()
                    Using form As New MainForm()
                        Ui.AnswerBox(DialogResult.OK)
@@ -115,7 +115,7 @@ Public Class SystemTests
     End Sub
 
     <Fact>
-    Public Sub J24_TrayShowsTheWindowMenuFollowsTheLockCloseHidesExitEnds()
+    Public Sub TrayShowsTheWindowMenuFollowsTheLockCloseHidesExitEnds()
         Ui.Run(Sub()
                    Dim form As New MainForm(True)
                    form.Show()
@@ -152,7 +152,7 @@ Public Class SystemTests
     End Sub
 
     <Fact>
-    Public Sub J25_ASecondStartWakesTheFirstWindowAndLeaves()
+    Public Sub ASecondStartWakesTheFirstWindowAndLeaves()
         Dim dir = CopyOfProgram()
         Dim first As New StringBuilder(), second As New StringBuilder()
         Dim p1 = Start(dir, "--startup", first)

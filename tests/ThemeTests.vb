@@ -1,13 +1,13 @@
 Imports System.Drawing
 
-''' <summary>J20 through the ribbon's theme drop-down, then ThemeManager's choice of colours.</summary>
+''' <summary>Themes through the ribbon's theme drop-down, then ThemeManager's choice of colours.</summary>
 Public Class ThemeTests
     Private Shared Sub Choose(form As MainForm, tag As String)
         DirectCast(Ui.GetField(form, "_themeCtx"), ContextMenuStrip).Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = tag).PerformClick()
     End Sub
 
     <Fact>
-    Public Sub J20_ChosenThemeOrCustomColoursAreKeptAndAppliedAtTheNextStart()
+    Public Sub ChosenThemeOrCustomColoursAreKeptAndAppliedAtTheNextStart()
         Try
             EntryTests.WithVault({},
                 Sub(form)

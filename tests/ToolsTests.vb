@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Drawing.Printing
 Imports System.Reflection
 
-''' <summary>J8-J12 and J16 through MainForm and its dialogs, then the clipboard and generator rules.</summary>
+''' <summary>Copying, showing, generating, visiting, quick search and printing through MainForm and its dialogs, then the clipboard and generator rules.</summary>
 Public Class ToolsTests
     Friend Shared Function U(name As String, user As String, pass As String, Optional site As String = "") As VaultEntry
         Return New VaultEntry With {.Name = name, .Username = user, .Password = pass, .Website = site}
@@ -38,7 +38,7 @@ Public Class ToolsTests
     End Function
 
     <Fact>
-    Public Sub J8_CopiesUserAndPasswordAndClearsThePasswordAfter30Seconds()
+    Public Sub CopiesUserAndPasswordAndClearsThePasswordAfter30Seconds()
         EntryTests.WithVault({U("a", "ann", "s3cret")},
             Sub(form)
                 EntryTests.Pick(form, "a")
@@ -81,7 +81,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub J9_ShowsPasswordsAndHidesThemAgainAfterTheSetMinutes()
+    Public Sub ShowsPasswordsAndHidesThemAgainAfterTheSetMinutes()
         EntryTests.WithVault({U("a", "ann", "s3cret")},
             Sub(form)
                 Ui.AnswerBox(DialogResult.Yes)
@@ -113,7 +113,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub J10_GeneratesAPasswordAloneToTheClipboardAndIntoTheEntryDialog()
+    Public Sub GeneratesAPasswordAloneToTheClipboardAndIntoTheEntryDialog()
         EntryTests.WithVault({},
             Sub(form)
                 Ui.Answer(Of GeneratorForm)(Sub(g)
@@ -166,7 +166,7 @@ Public Class ToolsTests
     ''' <summary>Opening a real site would start a browser (Process.Start, xdg-open under Mono), so
     ''' the test stops at the paths before it: no site, and the browser check with none found.</summary>
     <Fact>
-    Public Sub J11_VisitAndPrivateWithoutASiteSaySoAndFindNoBrowser()
+    Public Sub VisitAndPrivateWithoutASiteSaySoAndFindNoBrowser()
         EntryTests.WithVault({U("a", "ann", "p")},
             Sub(form)
                 EntryTests.Pick(form, "a")
@@ -196,7 +196,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub J12_QuickSearchCopiesTheUserThenThePasswordOnTheBalloonAndClearsBoth()
+    Public Sub QuickSearchCopiesTheUserThenThePasswordOnTheBalloonAndClearsBoth()
         EntryTests.WithVault({U("a", "ann", "pa"), U("b", "bob", "pb"), U("c", "cid", "")},
             Sub(form)
                 QuickSearch(form, "BOB")
@@ -234,7 +234,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub J16_PrintsPasswordsAndBookmarksOnTheirPages()
+    Public Sub PrintsPasswordsAndBookmarksOnTheirPages()
         Dim many = Enumerable.Range(1, 80).Select(Function(i) U("e" & i, "u", "p", "e" & i & ".gr")).ToList()
         many.Add(U("χωρίς κωδικό", "u", "", "x.gr"))
         EntryTests.WithVault(many.ToArray(),

@@ -4,7 +4,7 @@ Imports System.Text
 Imports System.Threading
 Imports System.Threading.Tasks
 
-''' <summary>J21 against an update server on 127.0.0.1 (Ui.LocalUpdateUrl), then the rules the check rests on.</summary>
+''' <summary>The update check against an update server on 127.0.0.1 (Ui.LocalUpdateUrl), then the rules the check rests on.</summary>
 Public Class UpdateTests
     ''' <summary>
     ''' Serves a manifest for version with one file, fenriZa.exe, until the returned socket is
@@ -37,7 +37,7 @@ Public Class UpdateTests
     End Function
 
     <Fact>
-    Public Sub J21_CheckNowDownloadsTheNewVersionAndClosingPutsItInPlace()
+    Public Sub CheckNowDownloadsTheNewVersionAndClosingPutsItInPlace()
         ' A copy of the program in a temporary folder stands for the folder beside the exe.
         Dim dir = Path.Combine(Path.GetTempPath(), "fenriZa_update_test")
         If Directory.Exists(dir) Then Directory.Delete(dir, True)
