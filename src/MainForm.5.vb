@@ -52,8 +52,6 @@ Partial Public Class MainForm
         SetStatus("Θέμα: " & ThemeManager.DisplayName(_settings.ThemeName))
     End Sub
 
-    ' === Split-container drag state ===
-
     ''' <summary>
     ''' Ticks the item whose Tag equals the current theme name in both the context menu and the
     ''' Theme menu, and unticks the others; items without a Tag are skipped, and nothing runs until

@@ -7,8 +7,6 @@ Imports System.Windows.Forms
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    ' ── Folder tree and favorites ──────────────────────────────────────
-    ' ── Tag selection & navigation ─────────────────────────────────────
 
     ' ── Delete selected folders ────────────────────────────────────────
     Private Sub DeleteFolders(paths As List(Of String), Optional mode As Integer = 1)
