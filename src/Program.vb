@@ -39,18 +39,18 @@ Friend Module Program
         End If
 
         Dim createdNew As Boolean
-        Dim port As Net.Sockets.TcpListener = Nothing
+        Dim listener As Net.Sockets.TcpListener = Nothing
         If Environment.OSVersion.Platform = PlatformID.Win32NT Then
             _singleInstanceMutex = New Mutex(True, MutexName, createdNew)
         Else
-            port = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, InstancePort)
-            Try : port.Start() : createdNew = True : Catch : End Try
+            listener = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, InstancePort)
+            Try : listener.Start() : createdNew = True : Catch : End Try
         End If
 
         If Not createdNew Then
             ' Υπάρχει ήδη instance — σήκωσε το παράθυρο του και φύγε
             Try
-                If port IsNot Nothing Then
+                If listener IsNot Nothing Then
                     Using New Net.Sockets.TcpClient("127.0.0.1", InstancePort)
                     End Using
                     Return
@@ -79,7 +79,7 @@ Friend Module Program
             Dim listenThread = New Thread(
                 Sub()
                     While True
-                        If WaitForWake(waitHandle, port) Then
+                        If WaitForWake(waitHandle, listener) Then
                             Try
                                 mainWindow.BeginInvoke(Sub() mainWindow.ShowWindow())
                             Catch
@@ -101,12 +101,12 @@ Friend Module Program
     End Sub
 
     ''' <summary>
-    ''' Waits for a second start: up to a second on the event, or (port given) until a connection
+    ''' Waits for a second start: up to a second on the event, or (listener given) until a connection
     ''' comes; that one is read until the caller closes it, so the port is free again at once.
     ''' </summary>
-    Private Function WaitForWake(handle As EventWaitHandle, port As Net.Sockets.TcpListener) As Boolean
-        If port Is Nothing Then Return handle.WaitOne(1000)
-        Using client = port.AcceptTcpClient()
+    Private Function WaitForWake(handle As EventWaitHandle, listener As Net.Sockets.TcpListener) As Boolean
+        If listener Is Nothing Then Return handle.WaitOne(1000)
+        Using client = listener.AcceptTcpClient()
             client.GetStream().ReadByte()
         End Using
         Return True
